@@ -54,7 +54,7 @@ internal class MailBeeLicenseKeyCreator
 		return BytesToHexString(mixed);
 	}
 
-	private static string CreateLicenseKeyThirdPart(string secondPart)
+	internal static string CreateLicenseKeyThirdPart(string secondPart)
 	{
 		byte[] secondPartBytes = HexStringToBytes(secondPart);
 		return BytesToHexString(GetDigestFromSecondPartBytes(secondPartBytes));
@@ -105,7 +105,7 @@ internal class MailBeeLicenseKeyCreator
 		return byteArray;
 	}
 
-	private static byte[] HexStringToBytes(string hexString)
+	internal static byte[] HexStringToBytes(string hexString)
 	{
 		byte[] result = new byte[0];
 		if (hexString.Length % 2 == 0)

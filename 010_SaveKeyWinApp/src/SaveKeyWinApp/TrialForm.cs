@@ -232,7 +232,7 @@ namespace SaveKeyWinApp
 
 		private void btn_GenerateTrial_Click(object sender, System.EventArgs e)
 		{
-			string trialLicenseKey = MailBeeLicenseKeyCreator.CreateLicenseKey(200, ProductsMask.None);
+			string trialLicenseKey = MailBeeLicenseKeyCreator.CreateLicenseKey(200, (global::ProductsMask)ProductsMask.None);
 			ProductInfo[] pInfos = new ProductInfo[1];
 			int i = 0;
 
