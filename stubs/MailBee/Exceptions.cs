@@ -14,3 +14,23 @@ namespace MailBee
 		public MailBeeLicenseException(string message) : base(message) { }
 	}
 }
+
+namespace MailBee
+{
+	/// <summary>The server could not be reached.</summary>
+	public class MailBeeConnectionException : MailBeeException
+	{
+		public MailBeeConnectionException(string message, Exception inner) : base(message, inner) { }
+	}
+
+	/// <summary>Abort() stopped the pending call.</summary>
+	public class MailBeeUserAbortException : MailBeeException
+	{
+		public MailBeeUserAbortException() : base("The operation was aborted by the user.") { }
+	}
+
+	public class MailBeeInvalidArgumentException : MailBeeException
+	{
+		public MailBeeInvalidArgumentException(string message) : base(message) { }
+	}
+}

@@ -4,7 +4,7 @@ using SaveKeyWinApp;
 
 namespace MailBee
 {
-	public class Global
+	public partial class Global
 	{
 		public static string LicenseKey { get; set; } = string.Empty;
 
