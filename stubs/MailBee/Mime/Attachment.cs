@@ -23,7 +23,7 @@ namespace MailBee.Mime
 		internal string ContentId { get; }
 	}
 
-	public class AttachmentCollection : IEnumerable<Attachment>
+	public partial class AttachmentCollection : IEnumerable<Attachment>
 	{
 		private readonly List<Attachment> items = new List<Attachment>();
 
