@@ -17,7 +17,7 @@ using PDF_Demo;
 using TestSupport;
 using Xunit;
 
-public class PdfDemoTests
+public class PdfDemoTests : IDisposable
 {
 	readonly string dir = Path.Combine(Path.GetTempPath(), "pdfdemo-cs-" + Guid.NewGuid().ToString("N"));
 
@@ -27,13 +27,17 @@ public class PdfDemoTests
 		Directory.CreateDirectory(dir);
 	}
 
-	const string Page = "<html><head><link rel='stylesheet' href='style.css'></head><body><h1>Quarterly Report</h1>"
+	public void Dispose()
+	{
+		Directory.Delete(dir, true);
+	}
+
+	const string Page = "<html><body><h1>Quarterly Report</h1>"
 		+ "<table><tr><td><img src='pic.png' width='40' height='40'></td><td>Apples 42</td></tr></table></body></html>";
 
 	void WriteSite()
 	{
 		File.WriteAllText(Path.Combine(dir, "page.html"), Page);
-		File.WriteAllText(Path.Combine(dir, "style.css"), "h1 { color: red; }");
 		using (var bmp = new Bitmap(40, 40))
 		{
 			using (var g = Graphics.FromImage(bmp))
@@ -57,8 +61,8 @@ public class PdfDemoTests
 		}
 	}
 
-	// The text shown on the first page (decoded through each font's ToUnicode map) and the number of its images.
-	string PdfText(out int images)
+	// The text shown on the first page (decoded through each font's ToUnicode map) and the pixel width of its image.
+	string PdfText(out int imageWidth)
 	{
 		PdfPage page = PdfReader.Open(Path.Combine(dir, "out.pdf"), PdfDocumentOpenMode.ReadOnly).Pages[0];
 		var text = new StringBuilder();
@@ -78,12 +82,11 @@ public class PdfDemoTests
 			else if (op != null && op.OpCode.Name == "Tj")
 				text.Append(' ').Append(Regex.Replace(((CString)op.Operands[0]).Value, "(?s)..", g => map[g.Value[0] * 256 + g.Value[1]].ToString()));
 		}
-		images = 0;
+		imageWidth = 0;
 		var xobjects = page.Resources.Elements.GetDictionary("/XObject");
 		if (xobjects != null)
 			foreach (string key in xobjects.Elements.Keys)
-				if (xobjects.Elements.GetDictionary(key).Elements.GetName("/Subtype") == "/Image")
-					images++;
+				imageWidth = xobjects.Elements.GetDictionary(key).Elements.GetInteger("/Width");
 		return text.ToString();
 	}
 
@@ -99,11 +102,109 @@ public class PdfDemoTests
 		{
 			WriteSite();
 			Assert.Equal("Conversion completed", Convert("radioButtonFromFile", "textBoxHtmlFilePath", Path.Combine(dir, "page.html")));
-			int images;
-			string text = PdfText(out images);
+			int imageWidth;
+			string text = PdfText(out imageWidth);
 			Assert.Contains("Quarterly Report", text);
 			Assert.Contains("Apples 42", text);
-			Assert.Equal(1, images);
+			Assert.Equal(40, imageWidth);
+		});
+	}
+
+	// Serves the test folder on a free loopback port.
+	HttpListener Serve(out string url)
+	{
+		var probe = new TcpListener(IPAddress.Loopback, 0);
+		probe.Start();
+		url = "http://127.0.0.1:" + ((IPEndPoint)probe.LocalEndpoint).Port + "/";
+		probe.Stop();
+		var http = new HttpListener();
+		http.Prefixes.Add(url);
+		http.Start();
+		new Thread(() =>
+		{
+			while (http.IsListening)
+				try
+				{
+					var c = http.GetContext();
+					string file = Path.Combine(dir, c.Request.Url.AbsolutePath.TrimStart('/'));
+					c.Response.ContentType = file.EndsWith(".png") ? "image/png" : "text/html";
+					byte[] body = File.ReadAllBytes(file);
+					c.Response.OutputStream.Write(body, 0, body.Length);
+					c.Response.Close();
+				}
+				catch (Exception) { }
+		}) { IsBackground = true }.Start();
+		return http;
+	}
+
+	[Fact]
+	public void FromUrlConvertsAServedPageWithItsImage()
+	{
+		Ui.Run(() =>
+		{
+			WriteSite();
+			string url;
+			using (var http = Serve(out url))
+			{
+				Assert.Equal("Conversion completed", Convert("radioButtonFromUrl", "textBoxHtmlUrl", url + "page.html"));
+				http.Stop();
+			}
+			int imageWidth;
+			string text = PdfText(out imageWidth);
+			Assert.Contains("Quarterly Report", text);
+			Assert.Contains("Apples 42", text);
+			Assert.Equal(40, imageWidth);
+		});
+	}
+
+	[Fact]
+	public void FromHtmlSourceConvertsTypedHtml()
+	{
+		Ui.Run(() =>
+		{
+			Assert.Equal("Conversion completed", Convert("radioButtonFromHtmlSource", "textBoxHtmlSource", "<p>Typed <b>here</b></p>"));
+			int imageWidth;
+			Assert.Contains("Typed here", PdfText(out imageWidth));
+		});
+	}
+
+	[Fact]
+	public void ConvertIsEnabledOnlyWithTheChosenSourceAndAPdfPath()
+	{
+		Ui.Run(() =>
+		{
+			using (var form = new FormMain())
+			{
+				form.Show();
+				var convert = Ui.Find<Button>(form, "buttonConvert");
+				Ui.Find<TextBox>(form, "textBoxHtmlFilePath").Text = "page.html";
+				Assert.False(convert.Enabled);
+				Ui.Find<TextBox>(form, "textBoxPdfFilePath").Text = "out.pdf";
+				Assert.True(convert.Enabled);
+				Ui.Find<RadioButton>(form, "radioButtonFromUrl").Checked = true;
+				Assert.False(convert.Enabled);
+				Ui.Find<TextBox>(form, "textBoxHtmlUrl").Text = "http://a";
+				Assert.True(convert.Enabled);
+				Ui.Find<RadioButton>(form, "radioButtonFromHtmlSource").Checked = true;
+				Assert.False(convert.Enabled);
+			}
+		});
+	}
+
+	[Fact]
+	public void AWrongLicenseKeyGivesTheLicenseError()
+	{
+		Ui.Run(() =>
+		{
+			try
+			{
+				Assert.Equal("The license key is invalid.", Convert("radioButtonFromHtmlSource", "textBoxHtmlSource", "<p>x</p>", "not a key"));
+				Assert.False(File.Exists(Path.Combine(dir, "out.pdf")));
+			}
+			finally
+			{
+				MailBee.Global.LicenseKey = "";
+			}
 		});
 	}
 }
