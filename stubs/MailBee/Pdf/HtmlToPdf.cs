@@ -17,6 +17,10 @@ namespace MailBee.Pdf
 			// PdfSharp would ask GDI for fonts, which Mono lacks.
 			if (GlobalFontSettings.FontResolver == null)
 				GlobalFontSettings.FontResolver = new DejaVuFontResolver();
+			PdfGenerator.AddFontFamilyMapping("serif", "DejaVu Serif");
+			PdfGenerator.AddFontFamilyMapping("Times New Roman", "DejaVu Serif");
+			PdfGenerator.AddFontFamilyMapping("monospace", "DejaVu Sans Mono");
+			PdfGenerator.AddFontFamilyMapping("Courier New", "DejaVu Sans Mono");
 		}
 
 		public HtmlToPdf()
@@ -92,7 +96,7 @@ namespace MailBee.Pdf
 			return uri.IsFile ? uri.LocalPath : uri.AbsoluteUri;
 		}
 
-		/// <summary>Every family maps to Debian's DejaVu Sans, Serif or Sans Mono.</summary>
+		/// <summary>Every family maps to Debian's DejaVu Sans, Serif or Sans Mono (fonts-dejavu-core: no italic files).</summary>
 		class DejaVuFontResolver : IFontResolver
 		{
 			const string Folder = "/usr/share/fonts/truetype/dejavu/";
@@ -100,8 +104,8 @@ namespace MailBee.Pdf
 			public FontResolverInfo ResolveTypeface(string familyName, bool isBold, bool isItalic)
 			{
 				string name = familyName.ToLowerInvariant();
-				string face = name.Contains("mono") || name.Contains("courier") || name.Contains("consol") ? "DejaVuSansMono"
-					: name.Contains("serif") && !name.Contains("sans") || name.Contains("times") || name.Contains("georgia") ? "DejaVuSerif"
+				string face = name.Contains("mono") ? "DejaVuSansMono"
+					: name.Contains("serif") && !name.Contains("sans") ? "DejaVuSerif"
 					: "DejaVuSans";
 				return new FontResolverInfo(face + (isBold ? "-Bold" : ""), false, isItalic);
 			}
