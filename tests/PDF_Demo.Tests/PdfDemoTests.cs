@@ -207,4 +207,14 @@ public class PdfDemoTests : IDisposable
 			}
 		});
 	}
+
+	[Fact]
+	public void AMissingHtmlFileShowsTheErrorAndWritesNoPdf()
+	{
+		Ui.Run(() =>
+		{
+			Assert.StartsWith("Could not read the HTML file", Convert("radioButtonFromFile", "textBoxHtmlFilePath", Path.Combine(dir, "missing.html")));
+			Assert.False(File.Exists(Path.Combine(dir, "out.pdf")));
+		});
+	}
 }
