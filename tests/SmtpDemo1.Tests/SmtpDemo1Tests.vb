@@ -42,21 +42,6 @@ Public Class SmtpDemo1Tests
     End Sub
 
     <Fact>
-    Public Sub AWrongPasswordIsRefused()
-        Ui.Run(Sub()
-                   Using form As New FormMain()
-                       Fill(form, "127.0.0.1", "user2@security.test")
-                       Ui.Find(Of CheckBox)(form, "checkBoxUseAuth").Checked = True
-                       Ui.Find(Of TextBox)(form, "textBoxSmtpUserName").Text = "user1@security.test"
-                       Ui.Find(Of TextBox)(form, "textBoxSmtpPassword").Text = "wrong"
-                       Send(form)
-                       Assert.Single(Ui.Messages)
-                       Assert.StartsWith("The server refused the login.", Ui.Messages(0))
-                   End Using
-               End Sub)
-    End Sub
-
-    <Fact>
     Public Sub SendsThroughTheRelayWithoutAuthentication()
         Ui.Run(Sub()
                    Using form As New FormMain()

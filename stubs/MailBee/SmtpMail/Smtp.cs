@@ -86,7 +86,7 @@ namespace MailBee.SmtpMail
 					{
 						try
 						{
-							Connect(server.Name, server.PortNumber, server.Security);
+							Connect(server);
 						}
 						catch (MailBeeConnectionException ex)
 						{
@@ -151,38 +151,38 @@ namespace MailBee.SmtpMail
 			return mime;
 		}
 
-		/// <summary>Connects Client to the server (TLS as asked) and raises OnConnected.</summary>
-		internal void Connect(string host, int port, SecureSocketOptions security)
+		/// <summary>
+		/// Connects Client to the server (TLS as the server's settings ask) and raises OnConnected.
+		/// Server certificates are accepted (self-signed test hosts) unless OnServerCertificate refuses.
+		/// </summary>
+		internal void Connect(SmtpServer server)
 		{
 			Close();
 			Client = new RefusalsClient(this, Log.ForProtocol());
-			Client.ServerCertificateValidationCallback = ValidateCertificate;
+			Client.ServerCertificateValidationCallback = (sender, certificate, chain, errors) =>
+			{
+				bool accept = true;
+				OnServerCertificate(server, certificate, chain, errors, ref accept);
+				return accept;
+			};
 			try
 			{
-				Client.Connect(host, port, security, abort.Token);
+				Client.Connect(server.Name, server.PortNumber, server.Security, abort.Token);
 			}
 			catch (Exception ex) when (ex is SocketException || ex is IOException || ex is TimeoutException)
 			{
-				throw new MailBeeConnectionException("Could not connect to " + host + ":" + port + ". " + ex.Message, ex);
+				throw new MailBeeConnectionException("Could not connect to " + server.Name + ":" + server.PortNumber + ". " + ex.Message, ex);
 			}
 			catch (Exception ex)
 			{
 				throw Translate(ex);
 			}
-			OnConnected(host, port);
-		}
-
-		// Server certificates are accepted (self-signed test hosts) unless a hook refuses them.
-		private bool ValidateCertificate(object sender, X509Certificate certificate, X509Chain chain, SslPolicyErrors errors)
-		{
-			bool accept = true;
-			OnServerCertificate(certificate, chain, errors, ref accept);
-			return accept;
+			OnConnected(server);
 		}
 
 		partial void OnMessageBuilt(ref MimeMessage mime);
-		partial void OnConnected(string host, int port);
-		partial void OnServerCertificate(X509Certificate certificate, X509Chain chain, SslPolicyErrors errors, ref bool accept);
+		partial void OnConnected(SmtpServer server);
+		partial void OnServerCertificate(SmtpServer server, X509Certificate certificate, X509Chain chain, SslPolicyErrors errors, ref bool accept);
 
 		// The strongest of the asked methods that the server offers; Auto lets MailKit choose.
 		private static readonly KeyValuePair<AuthenticationMethods, string>[] Mechanisms =
@@ -242,7 +242,7 @@ namespace MailBee.SmtpMail
 					{
 						try
 						{
-							Connect(hosts[i].ToString(), 25, SecureSocketOptions.None);
+							Connect(new SmtpServer { Name = hosts[i].ToString() });
 							break;
 						}
 						catch (MailBeeConnectionException) when (i + 1 < hosts.Count)
