@@ -71,7 +71,8 @@ namespace MailBee.SmtpMail
 		public bool Send()
 		{
 			abort = new CancellationTokenSource();
-			refused.Clear();
+			lock (refused)
+				refused.Clear();
 			MimeMessage mime = BuildMessage();
 			MailboxAddress sender = mime.From.Mailboxes.FirstOrDefault();
 			List<MailboxAddress> recipients = mime.To.Mailboxes.Concat(mime.Cc.Mailboxes).Concat(mime.Bcc.Mailboxes).ToList();
@@ -143,10 +144,11 @@ namespace MailBee.SmtpMail
 			return true;
 		}
 
-		/// <summary>The MIME message to send, built from Message.</summary>
+		/// <summary>The MIME message to send, built from Message and dated now.</summary>
 		internal MimeMessage BuildMessage()
 		{
 			MimeMessage mime = Message.ToMimeMessage();
+			mime.Date = DateTimeOffset.Now;
 			OnMessageBuilt(ref mime);
 			return mime;
 		}
