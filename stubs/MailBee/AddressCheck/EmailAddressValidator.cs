@@ -227,9 +227,11 @@ namespace MailBee.AddressCheck
 			else
 			{
 				string domain = email.Substring(email.LastIndexOf('@') + 1);
-				string[] hosts = DnsServers.GetMxHosts(domain);
-				Log.WriteLine("MX of " + domain + ": " + (hosts.Length == 0 ? "none" : string.Join(", ", hosts)));
-				level = hosts.Length == 0 ? AddressValidationLevel.DnsQuery : Talk(email, hosts, token, out reason);
+				List<IPAddress> hosts;
+				try { hosts = DnsServers.LookupMx(domain); }
+				catch (MailBeeException ex) { hosts = new List<IPAddress>(); reason = ex; }
+				Log.WriteLine("MX of " + domain + ": " + (hosts.Count == 0 ? "none" : string.Join(", ", hosts)));
+				level = hosts.Count == 0 ? AddressValidationLevel.DnsQuery : Talk(email, hosts, token, out reason);
 			}
 			if (token.IsCancellationRequested)
 				return;
@@ -238,12 +240,12 @@ namespace MailBee.AddressCheck
 		}
 
 		// Connects to the first MX host that greets, then talks SMTP up to RCPT TO.
-		private AddressValidationLevel Talk(string email, string[] hosts, CancellationToken token, out MailBeeException reason)
+		private AddressValidationLevel Talk(string email, List<IPAddress> hosts, CancellationToken token, out MailBeeException reason)
 		{
 			reason = null;
-			foreach (string host in hosts)
+			foreach (IPAddress host in hosts)
 			{
-				using (var client = new TcpClient())
+				using (var client = new TcpClient(host.AddressFamily))
 				using (token.Register(client.Close))
 				{
 					StreamReader reader;
