@@ -26,9 +26,13 @@ namespace MailBee.Security
 		public string IssuedBy { get { return X509.GetNameInfo(X509NameType.SimpleName, true); } }
 		public System.DateTime ValidToDate { get { return X509.NotAfter; } }
 
-		/// <summary>Builds the chain to a trusted root of this machine and names what is wrong.</summary>
+		/// <summary>
+		/// Builds the chain to a trusted root of this machine and names what is wrong; it needs a key
+		/// that covers MailBee.Security.
+		/// </summary>
 		public CertificateValidationFlags Validate()
 		{
+			Global.CheckLicense(null, SaveKeyWinApp.ProductsMask.Powerup);
 			CertificateValidationFlags flags = CertificateValidationFlags.None;
 			if ((sslErrors & SslPolicyErrors.RemoteCertificateNameMismatch) != 0)
 				flags |= CertificateValidationFlags.NameMismatch;
