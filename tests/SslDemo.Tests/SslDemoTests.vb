@@ -32,7 +32,7 @@ Public Class SslDemoTests
         SetText(form, "textBoxSmtpSubject", subject)
         SetText(form, "textBoxSmtpBody", "Hello over TLS")
         Ui.Find(Of Button)(form, "buttonSend").PerformClick()
-        Ui.WaitUntil(Function() Ui.Messages.Contains("Send process has been completed.") OrElse Ui.Messages.Any(Function(m) m.StartsWith("Server") = False))
+        Ui.WaitUntil(Function() Ui.Messages.Any(Function(m) Not m.StartsWith("Server certificate")))
     End Sub
 
     <Theory, InlineData(False, False), InlineData(True, True)>
@@ -103,7 +103,7 @@ Public Class SslDemoTests
                     SetText(form, "textBoxIncomingMailServer", "")
                     Ui.Find(Of Button)(form, "buttonGetLastEmail").PerformClick()
                     Ui.WaitUntil(Function() Ui.Messages.Count = 2)
-                    Assert.Equal({New FormatException().Message, "Server name is empty."}, Ui.Messages)
+                    Assert.Equal({"Input string was not in a correct format.", "Server name is empty."}, Ui.Messages)
                 End Using
             End Sub)
     End Sub
