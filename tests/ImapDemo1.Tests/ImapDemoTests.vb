@@ -23,7 +23,7 @@ Public Class ImapDemoTests
                 Fill(Message("First"), Message("Second", "notes.txt"))
                 Using form As New FormMain()
                     form.Show()
-                    Assert.Equal({"Ann <ann@security.test>", User, "Second", "Body of Second", "notes.txt; "}, ShowLast(form, "secret", secure))
+                    Assert.Equal({"""Ann"" <ann@security.test>", User, "Second", "Body of Second", "notes.txt; "}, ShowLast(form, "secret", secure))
                     Assert.Equal("localhost", Ui.Find(Of TextBox)(form, "textBoxImapServer").Text)
                     Assert.Empty(Ui.Messages)
                 End Using

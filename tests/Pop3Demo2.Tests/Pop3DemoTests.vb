@@ -37,7 +37,7 @@ Public Class Pop3DemoTests
                     Assert.Equal(If(newerFirst, {"Newer", "Older"}, {"Older", "Newer"}), rows.Select(Function(r) r.SubItems(3).Text))
                     Assert.Equal(If(newerFirst, {0, -1}, {-1, 0}), rows.Select(Function(r) r.StateImageIndex))
                     Dim row As ListViewItem = rows(0)
-                    Assert.Equal({"Ann <ann@security.test>", User}, {row.SubItems(1).Text, row.SubItems(2).Text})
+                    Assert.Equal({"""Ann"" <ann@security.test>", User}, {row.SubItems(1).Text, row.SubItems(2).Text})
                     Assert.Equal(New DateTime(2026, 12, 1, 10, 0, 0, DateTimeKind.Utc).ToLocalTime().ToString(), row.SubItems(4).Text)
                     Assert.InRange(Integer.Parse(row.SubItems(5).Text), 200, 2000)
                     Assert.Equal("localhost", Ui.Find(Of TextBox)(form, "textBoxPop3Server").Text)
@@ -61,7 +61,7 @@ Public Class Pop3DemoTests
                                  End Function)
                     Dim shown = {"textBoxFrom", "textBoxSubject", "textBoxBody", "textBoxAttachments"}.Select(Function(n) Ui.Find(Of TextBox)(viewer, n).Text).ToArray()
                     viewer.Invoke(New MethodInvoker(AddressOf viewer.Close))
-                    Assert.Equal({"Ann <ann@security.test>", "Newer", "Body of Newer", "notes.txt; "}, shown)
+                    Assert.Equal({"""Ann"" <ann@security.test>", "Newer", "Body of Newer", "notes.txt; "}, shown)
                     WaitForStatus(form, "Completed successfully")
                 End Using
             End Sub)

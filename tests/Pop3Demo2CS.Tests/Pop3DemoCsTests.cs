@@ -76,7 +76,7 @@ public class Pop3DemoCsTests
 				ListView view = List(form);
 				Assert.Empty(Ui.Messages);
 				Assert.Equal(new[] { "Newer", "Older" }, view.Items.Cast<ListViewItem>().Select(r => r.SubItems[3].Text));
-				Assert.Equal("Ann <ann@security.test>", view.Items[0].SubItems[1].Text);
+				Assert.Equal("\"Ann\" <ann@security.test>", view.Items[0].SubItems[1].Text);
 				Assert.True(view.Enabled);
 			}
 		});

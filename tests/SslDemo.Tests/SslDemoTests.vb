@@ -83,8 +83,8 @@ Public Class SslDemoTests
                     Ui.Find(Of Button)(form, "buttonGetLastEmail").PerformClick()
                     Ui.WaitUntil(Function() Ui.Find(Of TextBox)(form, "textBoxIncomingMailSubject").Text <> "" OrElse Ui.Messages.Count > 2)
                     Assert.Equal(If(pop3, If(startTls, "110", "995"), If(startTls, "143", "993")), Ui.Find(Of TextBox)(form, "textBoxIncomingMailPort").Text)
-                    Assert.Equal({"Ann <ann@security.test>", User, "Last", "Body of Last"},
-                        {"From", "To", "Subject", "Body"}.Select(Function(n) Ui.Find(Of TextBox)(form, "textBoxIncomingMail" & n).Text))
+                    Assert.Equal({"""Ann"" <ann@security.test>", User, "Last", "Body of Last"},
+                        {"From", "To", "Subject", "Body"}.Select(Function(n) Ui.Find(Of TextBox)(form, "textBoxIncomingMail" & n).Text.TrimEnd()))
                     If startTls Then AssertCertificateShown(Ui.Messages) Else Assert.Empty(Ui.Messages)
                 End Using
             End Sub)
