@@ -9,7 +9,8 @@ Partial Public Class fMain
     Inherits System.Windows.Forms.Form
 
 #Region "Load from IMAP"
-    Private Async Function LoadFromImapFolderAsync() As Task
+    ' Lists the folders of the IMAP account and puts the one the user picks into the folder box
+    Private Async Function SelectImapFolderFromListAsync() As Task
         Dim imap As Imap
         Dim imapFolders As FolderCollection
 
@@ -56,8 +57,7 @@ Partial Public Class fMain
         imap = Nothing
 
         SetStatusAfterOperation()
-        ' Clearing the flag here means LoadMessagesAsync does not call FilterMessages after this
-        ' source.
+        ' The listing is a whole operation of its own, so it clears the flag itself.
         isOperationInProgress = False
         LockControls(True)
 
@@ -76,6 +76,56 @@ Partial Public Class fMain
 
             imapFoldersForm.Dispose()
         End If
+    End Function
+
+    ' Loads spam and non-spam messages from an IMAP folder asynchronously
+    Private Async Function LoadFromImapFolderAsync() As Task
+        Dim count As Integer = 0
+
+        If Not SetLicense(False, True, False) Then Exit Function
+
+        imp = New Imap
+        imp.Log.Enabled = True
+        imp.Log.MemoryLog = True
+        imp.Log.MaxSize = 4096
+        lStatus.Text = "Connecting to IMAP server"
+        ' This lets the status label repaint before the connection starts.
+        Application.DoEvents()
+        Try
+            If cbUseImapSsl.Checked Then
+                imp.SslMode = SslStartupMode.OnConnect
+                Await imp.ConnectAsync(tbImapServerName.Text, 993)
+            Else
+                Await imp.ConnectAsync(tbImapServerName.Text)
+            End If
+            lStatus.Text = "Logging in IMAP account"
+            Await imp.LoginAsync(tbImapLogin.Text, tbImapPassword.Text)
+            lStatus.Text = "Selecting IMAP folder"
+            Await imp.SelectFolderAsync(tbImapFolderName.Text)
+            ' nudMaxMsgCount has a minimum of 1, so count is zero only when the folder is empty.
+            count = IIf(nudMaxMsgCount.Value > imp.MessageCount, imp.MessageCount, Convert.ToInt32(nudMaxMsgCount.Value))
+            If count > 0 Then
+                pbLoading.Maximum = count
+                AddHandler imp.EnvelopeDownloaded, AddressOf OnEnvelopeDownloaded
+                lStatus.Text = "Downloading e-mails"
+                ' The range covers the last count messages, 1-based: with MessageCount 250 and
+                ' count 100 it is "151:250". The result replaces msgs.
+                msgs = Await imp.DownloadEntireMessagesAsync((imp.MessageCount - count + 1).ToString() + ":" + _
+                    imp.MessageCount.ToString(), False)
+            End If
+            lStatus.Text = "Disconnecting from server"
+            Await imp.DisconnectAsync()
+            If count = 0 Then
+                MessageBox.Show("The selected IMAP folder does not contain any messages.")
+            End If
+        Catch ex As MailBeeUserAbortException
+            isOperationInProgress = False
+        Catch ex As MailBeeException
+            Dim dbgInfo As String = imp.Log.GetMemoryLog()
+            imp.Dispose()
+            ShowErrorReport(ex.Message, dbgInfo)
+        End Try
+        imp = Nothing
     End Function
 
 #End Region
