@@ -50,7 +50,7 @@ Friend Module Mail
             End Try
             folder.Open(FolderAccess.ReadWrite)
             If folder.Count > 0 Then
-                folder.AddFlags(New UniqueIdRange(UniqueId.MinValue, UniqueId.MaxValue), MessageFlags.Deleted, True)
+                folder.AddFlags(UniqueIdRange.All, MessageFlags.Deleted, True)
                 folder.Expunge()
             End If
             For Each f As String In Directory.GetFiles(emlFolder).OrderBy(Function(n) n)
