@@ -181,7 +181,7 @@ Public Class AntiSpamTests
                 Click(f, "bLoadMessages")
                 Ui.WaitUntil(Function() report IsNot Nothing)
                 Assert.Contains(vbCrLf & vbCrLf & "Last 4KB of the log file follows:" & vbCrLf, report)
-                Assert.Contains("LOGIN", report.Substring(report.IndexOf("follows:")))
+                Assert.Contains("NO [AUTHENTICATIONFAILED]", report.Substring(report.IndexOf("follows:")))
                 Assert.Equal(0, Rows(f).Count)
             End Sub)
     End Sub

@@ -252,7 +252,7 @@ public class AntiSpamTests
 			Click(f, "bLoadMessages");
 			Ui.WaitUntil(() => report != null);
 			Assert.Contains("\r\n\r\nLast 4KB of the log file follows:\r\n", report);
-			Assert.Contains("LOGIN", report.Substring(report.IndexOf("follows:")));
+			Assert.Contains("NO [AUTHENTICATIONFAILED]", report.Substring(report.IndexOf("follows:")));
 			Assert.Empty(Rows(f));
 		});
 	}
