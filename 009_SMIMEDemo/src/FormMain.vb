@@ -235,4 +235,204 @@ Partial Public Class FormMain
         End Try
     End Function
 
+    Private signingCert As Certificate = Nothing
+    Private encryptionCerts As CertificateCollection = Nothing
+    Private decryptionStore As CertificateStore = Nothing
+
+    ''' <summary>
+    ''' Main constructor.
+    ''' </summary>
+    Public Sub New()
+        ' Required for Windows Form Designer support.
+        InitializeComponent()
+    End Sub
+
+    ''' <summary>
+    ''' The main entry point for the application.
+    ''' </summary>
+    <STAThread()> _
+    Shared Sub Main()
+        Application.Run(New FormMain())
+    End Sub
+
+    ''' <summary>
+    ''' Assigns the MailBee license key entered on the form.
+    ''' </summary>
+    Private Function InitMailBeeLicense() As Boolean
+        Try
+            ' Assign MailBee license key.
+            Global.MailBee.Global.LicenseKey = textBoxLicenseKey.Text
+            Return True
+        Catch e As MailBee.MailBeeLicenseException
+            MessageBox.Show(e.Message, "Error")
+            Return False
+        End Try
+    End Function
+
+    Private Async Sub buttonSend_Click(ByVal sender As Object, ByVal e As EventArgs) Handles buttonSend.Click
+        Await buttonSendEmail_ClickAsync()
+    End Sub
+
+    Private Async Sub buttonGetLastEmail_Click(ByVal sender As Object, ByVal e As EventArgs) Handles buttonGetLastEmail.Click
+        Await buttonReceiveEmail_ClickAsync()
+    End Sub
+
+    ''' <summary>
+    ''' Enables or disables "User Name" and "Password" text boxes on SMTP tab depending on
+    ''' "Authenticate on SMTP Server" checkbox.
+    ''' </summary>
+    Private Sub checkBoxUseSMTPAuth_Click(ByVal sender As Object, ByVal e As EventArgs) Handles checkBoxUseSMTPAuth.Click
+        textBoxSMTPUserName.Enabled = checkBoxUseSMTPAuth.Checked
+        textBoxSMTPPassword.Enabled = checkBoxUseSMTPAuth.Checked
+    End Sub
+
+    ''' <summary>
+    ''' Loads signing certificate with private key from the default system (Personal "MY") store by sender's e-mail address.
+    ''' </summary>
+    Private Sub LoadSigningCertFromSender()
+        signingCert = Nothing
+        Dim certStore As New CertificateStore("MY", CertStoreType.System, Nothing)
+        Dim senderEmail As String = MailBee.Mime.EmailAddress.Parse(textBoxSMTPFrom.Text).Email
+        ' Requires at least one character before '@'. This rejects an empty address and one
+        ' that starts with '@'.
+        If senderEmail.IndexOf("@"c) < 1 Then
+            MessageBox.Show("No sender (account@domain) specified.", "Error")
+            checkBoxSign.Checked = False
+        Else
+            Dim certs As CertificateCollection = certStore.FindCertificates(senderEmail, CertificateFields.EmailAddress)
+            Dim found As Boolean = False
+            ' Takes the first matching certificate that has a private key. Certificates
+            ' without one cannot sign.
+            For Each cert As Certificate In certs
+                If cert.HasPrivateKey Then
+                    signingCert = cert
+                    found = True
+                    Exit For
+                End If
+            Next
+            If Not found Then
+                MessageBox.Show("No private certificate found for the sender (" & senderEmail & ").")
+                checkBoxSign.Checked = False
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Handles sign message checkbox check/uncheck event, displays certificates selection form if required.
+    ''' </summary>
+    Private Sub checkBoxSign_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles checkBoxSign.CheckedChanged
+        ' Cleared on every toggle, so unchecking always drops the previously chosen
+        ' certificate.
+        signingCert = Nothing
+        If checkBoxSign.Checked Then
+            If Not InitMailBeeLicense() Then
+                ' Setting Checked to False re-enters this handler. That inner call only clears
+                ' the certificate.
+                checkBoxSign.Checked = False
+                Return
+            End If
+
+            If checkBoxManualCertSelect.Checked Then
+                Dim cs As New CertSearch(True)
+                If cs.ShowDialog() = DialogResult.OK Then
+                    signingCert = cs.ResultCertificates(0)
+                Else
+                    checkBoxSign.Checked = False
+                End If
+            Else
+                Me.LoadSigningCertFromSender()
+            End If
+
+            If signingCert IsNot Nothing Then
+                MessageBox.Show("The message will be signed with """ & signingCert.EmailAddress & """ certificate during sending.")
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Loads encryption certificates from the default system Address Book store by recipients' accounts / domains.
+    ''' </summary>
+    Private Sub LoadEncryptionCertsFromRecipients()
+        Dim addrBookStore As New CertificateStore("AddressBook", CertStoreType.System, Nothing)
+        encryptionCerts = Nothing
+        Dim eaColl As MailBee.Mime.EmailAddressCollection = MailBee.Mime.EmailAddressCollection.Parse(textBoxSMTPTo.Text)
+        If eaColl.Count = 0 Then
+            MessageBox.Show("No recipients specified.", "Error")
+            checkBoxEncrypt.Checked = False
+            Return
+        Else
+            encryptionCerts = New CertificateCollection()
+            For Each eAddr As MailBee.Mime.EmailAddress In eaColl
+                ' Recipient certificates come from the AddressBook store and need no private
+                ' key. The first match for each address is used.
+                Dim certs As CertificateCollection = addrBookStore.FindCertificates(eAddr.Email, CertificateFields.EmailAddress)
+                If certs.Count = 0 Then
+                    MessageBox.Show("No certificate found for """ & eAddr.Email & """ recipient.", "Error")
+                    checkBoxEncrypt.Checked = False
+                    ' A single recipient with no certificate cancels encryption for everyone,
+                    ' so the message is never encrypted for only part of the list.
+                    encryptionCerts = Nothing
+                    Exit For
+                Else
+                    encryptionCerts.Add(certs(0))
+                End If
+            Next
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Handles encrypt message checkbox check/uncheck event, displays certificates selection form if required.
+    ''' </summary>
+    Private Sub checkBoxEncrypt_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles checkBoxEncrypt.CheckedChanged
+        ' Cleared on every toggle, so unchecking always drops the previously chosen
+        ' recipients.
+        encryptionCerts = Nothing
+        If checkBoxEncrypt.Checked Then
+            If Not InitMailBeeLicense() Then
+                checkBoxEncrypt.Checked = False
+                Return
+            End If
+
+            If checkBoxManualCertSelect.Checked Then
+                Dim cs As New CertSearch(False)
+                If cs.ShowDialog() = DialogResult.OK Then
+                    encryptionCerts = cs.ResultCertificates
+                Else
+                    checkBoxEncrypt.Checked = False
+                End If
+            Else
+                Me.LoadEncryptionCertsFromRecipients()
+            End If
+
+            ' Still Nothing here when selection was cancelled or any recipient lacked a
+            ' certificate, so no confirmation is shown.
+            If encryptionCerts IsNot Nothing Then
+                Dim recipients As String = String.Empty
+                For Each cert As Certificate In encryptionCerts
+                    If recipients.Length > 0 Then
+                        recipients &= ", """ & cert.EmailAddress & """"
+                    Else
+                        recipients &= """" & cert.EmailAddress & """"
+                    End If
+                Next
+                MessageBox.Show("The message will be encrypted with " & recipients & " certificate(s) during sending.")
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Handles "Decrypt using" button click, displays store selection form.
+    ''' </summary>
+    Private Sub buttonDecryptUsing_Click(ByVal sender As Object, ByVal e As EventArgs) Handles buttonDecryptUsing.Click
+        If Not InitMailBeeLicense() Then
+            Return
+        End If
+
+        Dim ss As New SelectStore()
+        ' Cancelling the dialog keeps the store that was chosen before.
+        If ss.ShowDialog() = DialogResult.OK Then
+            decryptionStore = ss.ResultStore
+        End If
+    End Sub
+
 End Class
