@@ -87,10 +87,12 @@ namespace MailBee.Security
 		class Context : TemporarySecureMimeContext
 		{
 			public readonly List<Certificate> Keys = new List<Certificate>();
+			public bool KeyFound;
 
 			protected override AsymmetricKeyParameter GetPrivateKey(ISelector<BcCertificate> selector)
 			{
 				Certificate cert = Keys.FirstOrDefault(c => c.HasPrivateKey && selector.Match(c.Bc));
+				KeyFound |= cert != null;
 				return cert == null ? null : cert.PrivateKey;
 			}
 		}
@@ -158,7 +160,7 @@ namespace MailBee.Security
 				{
 					return WithBody(m, ((ApplicationPkcs7Mime)m.Body).Decrypt(ctx));
 				}
-				catch (CertificateNotFoundException ex)
+				catch (Exception ex) when (!ctx.KeyFound)
 				{
 					throw new MailBeeSmimeWin32Exception("Cannot find the certificate and private key for decryption. " + ex.Message, NoDecryptCert);
 				}

@@ -1,0 +1,23 @@
+#!/bin/bash
+# Test certificates for 009, made once per machine into $1 (default /tmp/smime-certs): a CA
+# (into the user's "Root" store), user8 and user9 with their keys (into "MY", and as .pfx files,
+# password "secret") and their certificates (into "AddressBook", and as .cer files).
+set -e
+D=${1:-/tmp/smime-certs}
+[ -f "$D/done" ] && exit 0
+mkdir -p "$D" && cd "$D"
+openssl req -x509 -newkey rsa:2048 -nodes -keyout ca.key -out ca.pem -days 3650 -subj "/CN=Security Test CA" 2>/dev/null
+openssl x509 -in ca.pem -outform der -out ca.cer
+certmgr -add -c Trust ca.cer | grep -q "1 certificate"
+for u in user8 user9; do
+  openssl req -newkey rsa:2048 -nodes -keyout $u.key -out $u.csr -subj "/CN=$u/emailAddress=$u@security.test" 2>/dev/null
+  printf "subjectAltName=email:$u@security.test\nkeyUsage=digitalSignature,keyEncipherment\nextendedKeyUsage=emailProtection\n" > $u.ext
+  openssl x509 -req -in $u.csr -CA ca.pem -CAkey ca.key -CAcreateserial -days 3650 -extfile $u.ext -out $u.pem 2>/dev/null
+  openssl x509 -in $u.pem -outform der -out $u.cer
+  # Mono's own PKCS#12 reader (certmgr) needs the older 3DES/SHA1 form.
+  openssl pkcs12 -export -in $u.pem -inkey $u.key -out $u.pfx -passout pass:secret -keypbe PBE-SHA1-3DES -certpbe PBE-SHA1-3DES -macalg sha1
+  certmgr -importKey -c -p secret My $u.pfx | grep -q "1 key"
+  certmgr -add -c My $u.cer | grep -q "1 certificate"
+  certmgr -add -c AddressBook $u.cer | grep -q "1 certificate"
+done
+touch done
