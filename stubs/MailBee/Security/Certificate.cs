@@ -36,19 +36,18 @@ namespace MailBee.Security
 		All = 0xFFFF, CertificatesAll = All
 	}
 
-	/// <summary>A certificate, held as BouncyCastle's, with its private key where it has one.</summary>
+	/// <summary>A certificate, also held as BouncyCastle's, with its private key where it has one.</summary>
 	public partial class Certificate
 	{
-		internal readonly BcCertificate Bc;
-		private readonly X509Certificate2 storeCert;
+		private BcCertificate bc;
 		private AsymmetricKeyParameter key;
 		private string alias = string.Empty;
 
-		internal Certificate(BcCertificate cert, AsymmetricKeyParameter privateKey, X509Certificate2 fromStore)
+		internal Certificate(BcCertificate cert, AsymmetricKeyParameter privateKey)
 		{
-			Bc = cert;
+			bc = cert;
 			key = privateKey;
-			storeCert = fromStore;
+			X509 = new X509Certificate2(cert.GetEncoded());
 		}
 
 		public Certificate(string fileName, CertFileType type, string password)
@@ -58,22 +57,27 @@ namespace MailBee.Security
 				Certificate first = LoadPfx(fileName, password).FirstOrDefault(c => c.key != null);
 				if (first == null)
 					throw new MailBeeCertificateStoreWin32Exception("The PFX file holds no certificate with a private key.", unchecked((int)0x80092004));
-				Bc = first.Bc;
+				bc = first.bc;
 				key = first.key;
-				return;
 			}
-			try
+			else
 			{
-				using (Stream s = System.IO.File.OpenRead(fileName))
-					Bc = new Org.BouncyCastle.X509.X509CertificateParser().ReadCertificate(s);
+				try
+				{
+					using (Stream s = System.IO.File.OpenRead(fileName))
+						bc = new Org.BouncyCastle.X509.X509CertificateParser().ReadCertificate(s);
+				}
+				catch (Exception ex)
+				{
+					throw new MailBeeCertificateStoreWin32Exception("The certificate could not be loaded: " + ex.Message, ex is FileNotFoundException ? 2 : unchecked((int)0x8009310B));
+				}
+				if (bc == null)
+					throw new MailBeeCertificateStoreWin32Exception("The file holds no certificate.", unchecked((int)0x8009310B));
 			}
-			catch (Exception ex)
-			{
-				throw new MailBeeCertificateStoreWin32Exception("The certificate could not be loaded: " + ex.Message, ex is FileNotFoundException ? 2 : unchecked((int)0x8009310B));
-			}
-			if (Bc == null)
-				throw new MailBeeCertificateStoreWin32Exception("The file holds no certificate.", unchecked((int)0x8009310B));
+			X509 = new X509Certificate2(bc.GetEncoded());
 		}
+
+		internal BcCertificate Bc { get { return bc ?? (bc = DotNetUtilities.FromX509Certificate(X509)); } }
 
 		internal static List<Certificate> LoadPfx(string fileName, string password)
 		{
@@ -94,13 +98,10 @@ namespace MailBee.Security
 			{
 				X509CertificateEntry entry = store.GetCertificate(alias);
 				if (entry != null)
-					result.Add(new Certificate(entry.Certificate, store.IsKeyEntry(alias) ? store.GetKey(alias).Key : null, null) { alias = alias });
+					result.Add(new Certificate(entry.Certificate, store.IsKeyEntry(alias) ? store.GetKey(alias).Key : null) { alias = alias });
 			}
 			return result;
 		}
-
-		public string IssuedTo { get { return Name(Bc.SubjectDN); } }
-		public string IssuedBy { get { return Name(Bc.IssuerDN); } }
 
 		public string EmailAddress
 		{
@@ -116,24 +117,19 @@ namespace MailBee.Security
 		}
 
 		/// <summary>The friendly name a store or PFX file gives the certificate.</summary>
-		internal string FriendlyName { get { return storeCert != null ? storeCert.FriendlyName : alias; } }
+		internal string FriendlyName { get { return alias.Length > 0 ? alias : X509.FriendlyName; } }
 
-		public bool HasPrivateKey { get { return key != null || (storeCert != null && storeCert.HasPrivateKey); } }
+		public bool HasPrivateKey { get { return key != null || X509.HasPrivateKey; } }
 
-		/// <summary>The private key, read from Mono's key pair store for a certificate of a system store.</summary>
+		/// <summary>The private key; Mono's key pair store gives it for a certificate of a system store.</summary>
 		internal AsymmetricKeyParameter PrivateKey
 		{
 			get
 			{
-				if (key == null && storeCert != null && storeCert.HasPrivateKey)
-					key = DotNetUtilities.GetRsaKeyPair(((RSA)storeCert.PrivateKey).ExportParameters(true)).Private;
+				if (key == null && X509.HasPrivateKey)
+					key = DotNetUtilities.GetRsaKeyPair(((RSA)X509.PrivateKey).ExportParameters(true)).Private;
 				return key;
 			}
-		}
-
-		private static string Name(Org.BouncyCastle.Asn1.X509.X509Name dn)
-		{
-			return dn.GetValueList(Org.BouncyCastle.Asn1.X509.X509Name.CN).FirstOrDefault() ?? dn.ToString();
 		}
 
 		internal bool Matches(string text, CertificateFields fields)
@@ -187,7 +183,7 @@ namespace MailBee.Security
 			{
 				store.Open(flags);
 				foreach (X509Certificate2 c in store.Certificates)
-					certs.Add(new Certificate(DotNetUtilities.FromX509Certificate(c), null, c));
+					certs.Add(new Certificate(c));
 			}
 			catch (Exception ex) when (ex is CryptographicException || ex is ArgumentException || ex is IOException)
 			{

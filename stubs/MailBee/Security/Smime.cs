@@ -210,7 +210,7 @@ namespace MailBee.Security
 					if (!IsTrusted(cert, extra))
 						result |= MessageVerificationFlags.CertificateNotTrusted;
 					string from = m.From.Mailboxes.Select(a => a.Address).FirstOrDefault() ?? string.Empty;
-					if (!string.Equals(new Certificate(cert, null, null).EmailAddress, from, StringComparison.OrdinalIgnoreCase))
+					if (!string.Equals(new Certificate(cert, null).EmailAddress, from, StringComparison.OrdinalIgnoreCase))
 						result |= MessageVerificationFlags.EmailAddressMismatch;
 				}
 			}
