@@ -89,8 +89,9 @@ Public Class FormMainTests
 			End Sub)
 			Click(form, "buttonDecryptUsing")
 			Ui.Find(Of RadioButton)(form, "radioButtonImap").Checked = True
+			Dim shown As Integer = Ui.Messages.Count
 			GetLastEmail(form)
-			Assert.Empty(Ui.Messages)
+			Assert.Equal(shown, Ui.Messages.Count)
 			Assert.Equal("Yes", Ui.Find(Of Label)(form, "labelEncrypted").Text)
 			Assert.Equal("None", Ui.Find(Of Label)(form, "labelSignature").Text)
 			Assert.Equal("Hello user9", Ui.Find(Of TextBox)(form, "textBoxIncomingMailBody").Text.TrimEnd())

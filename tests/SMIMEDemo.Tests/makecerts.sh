@@ -6,6 +6,10 @@ set -e
 D=${1:-/tmp/smime-certs}
 [ -f "$D/done" ] && exit 0
 mkdir -p "$D" && cd "$D"
+# Test certificates of an earlier run whose files are gone would be found first: drop them.
+for f in ~/.config/.mono/certs/{My,AddressBook,Trust}/*.cer; do
+  openssl x509 -inform der -in "$f" -noout -subject 2>/dev/null | grep -qE "user[89]@security.test|Security Test CA" && rm -f "$f"
+done
 openssl req -x509 -newkey rsa:2048 -nodes -keyout ca.key -out ca.pem -days 3650 -subj "/CN=Security Test CA" 2>/dev/null
 openssl x509 -in ca.pem -outform der -out ca.cer
 certmgr -add -c Trust ca.cer | grep -q "1 certificate"
