@@ -1,6 +1,5 @@
 // Stand-in for the mail component library the Security programs were written against.
 using System;
-using System.Linq;
 using System.Net.Security;
 using System.Security.Cryptography.X509Certificates;
 using System.Threading;
@@ -14,8 +13,6 @@ namespace MailBee.SmtpMail
 	{
 		private EventHandler<TlsStartedEventArgs> tlsStarted;
 		private SynchronizationContext tlsStartedContext;
-		private Certificate serverCertificate;
-
 		/// <summary>
 		/// Raised once TLS is up with a server, its SslCertificates filled; on the SynchronizationContext
 		/// of the code that attached the handler, while the send waits.
@@ -26,18 +23,15 @@ namespace MailBee.SmtpMail
 			remove { tlsStarted -= value; }
 		}
 
-		partial void OnServerCertificate(X509Certificate certificate, X509Chain chain, SslPolicyErrors errors, ref bool accept)
+		partial void OnServerCertificate(SmtpServer server, X509Certificate certificate, X509Chain chain, SslPolicyErrors errors, ref bool accept)
 		{
-			serverCertificate = new Certificate(new X509Certificate2(certificate), errors);
+			server.SslCertificates.Server = new Certificate(new X509Certificate2(certificate), errors);
 		}
 
-		partial void OnConnected(string host, int port)
+		partial void OnConnected(SmtpServer server)
 		{
 			if (!Client.IsSecure)
 				return;
-			SmtpServer server = SmtpServers.Items.FirstOrDefault(s => s.Name == host && s.PortNumber == port);
-			if (server != null)
-				server.SslCertificates.Server = serverCertificate;
 			EventHandler<TlsStartedEventArgs> handler = tlsStarted;
 			if (handler == null)
 				return;
