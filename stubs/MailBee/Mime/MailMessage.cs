@@ -81,14 +81,23 @@ namespace MailBee.Mime
 
 		internal static MailMessage FromMimeMessage(MimeMessage message)
 		{
-			var msg = new MailMessage { Source = message };
-			msg.From.SetFrom(message.From.Mailboxes.FirstOrDefault());
-			msg.To.SetFrom(message.To);
-			msg.Cc.SetFrom(message.Cc);
-			msg.Subject = message.Subject ?? string.Empty;
-			msg.Date = message.Date.LocalDateTime;
-			msg.BodyPlainText = message.TextBody ?? string.Empty;
-			msg.BodyHtmlText = message.HtmlBody ?? string.Empty;
+			var msg = new MailMessage();
+			msg.ReadFrom(message);
+			return msg;
+		}
+
+		/// <summary>Takes the fields, bodies and attachments of the MIME message.</summary>
+		private void ReadFrom(MimeMessage message)
+		{
+			Source = message;
+			From.SetFrom(message.From.Mailboxes.FirstOrDefault());
+			To.SetFrom(message.To);
+			Cc.SetFrom(message.Cc);
+			Subject = message.Subject ?? string.Empty;
+			Date = message.Date.LocalDateTime;
+			BodyPlainText = message.TextBody ?? string.Empty;
+			BodyHtmlText = message.HtmlBody ?? string.Empty;
+			Attachments.Clear();
 			foreach (MimePart part in message.BodyParts.OfType<MimePart>())
 			{
 				if (part is TextPart && !part.IsAttachment)
@@ -96,11 +105,10 @@ namespace MailBee.Mime
 				using (var data = new MemoryStream())
 				{
 					part.Content.DecodeTo(data);
-					msg.Attachments.Add(new Attachment(part.FileName ?? part.ContentId ?? "attachment", data.ToArray(),
+					Attachments.Add(new Attachment(part.FileName ?? part.ContentId ?? "attachment", data.ToArray(),
 						part.ContentType.MimeType, part.IsAttachment ? null : part.ContentId));
 				}
 			}
-			return msg;
 		}
 
 		internal static MailMessage Load(Stream stream)
