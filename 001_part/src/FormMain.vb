@@ -62,9 +62,11 @@ Public Class FormMain
 
             ' Set message
             If checkBoxHTML.Checked Then
+                mailer.Message.BodyPlainText = String.Empty
                 mailer.Message.BodyHtmlText = textBoxBody.Text
             Else
                 mailer.Message.BodyPlainText = textBoxBody.Text
+                mailer.Message.BodyHtmlText = String.Empty
             End If
 
             ' Send it

@@ -291,6 +291,7 @@ public class FormMain : System.Windows.Forms.Form
 	private void UnlockControls()
 	{
 		buttonGetMailList.Enabled = true;
+		checkBoxNewerFirst.Enabled = true;
 		listViewMsgs.Enabled = true;
 	}
 
@@ -333,6 +334,7 @@ public class FormMain : System.Windows.Forms.Form
         this.buttonGetMailList.Enabled = false;
         this.checkBoxNewerFirst.Enabled = false;
         this.listViewMsgs.Enabled = false;
+        this.listViewMsgs.Items.Clear();
         Pop3MessageInfoCollection info = null;
         
         // On failure the controls disabled above stay disabled.
@@ -399,6 +401,7 @@ public class FormMain : System.Windows.Forms.Form
             // again.
             pop = null;
             labelStatus.Text = "Not Connected...";
+            UnlockControls();
         }
     }
 

@@ -81,6 +81,7 @@ Partial Public Class FormMain
             ' When aborted, the application exits without disconnecting or unlocking controls.
             If Me.aborted Then
                 Application.Exit()
+                Return
             ElseIf mailer.IsConnected Then
                 ' A failed disconnect is reported on its own; the original error is still shown
                 ' after it.

@@ -83,7 +83,7 @@ public class Pop3DemoCsTests
 	}
 
 	[Fact]
-	public void DoubleClickSavesTheMessageByItsUidl()
+	public void ListingTwiceThenDoubleClickSavesTheMessageByItsUidl()
 	{
 		Ui.Run(() =>
 		{
@@ -96,7 +96,10 @@ public class Pop3DemoCsTests
 			{
 				using (FormMain form = Open())
 				{
+					List(form);
 					ListView view = List(form);
+					Assert.Equal(2, view.Items.Count);
+					Assert.True(Ui.Find<CheckBox>(form, "checkBoxNewerFirst").Enabled);
 					view.Items[1].Selected = true;
 					typeof(ListView).GetMethod("OnItemActivate", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(view, new object[] { EventArgs.Empty });
 					Ui.WaitUntil(() => view.Enabled);
@@ -112,6 +115,25 @@ public class Pop3DemoCsTests
 			{
 				Environment.CurrentDirectory = before;
 				Directory.Delete(dir, true);
+			}
+		});
+	}
+
+	[Fact]
+	public void AFailedListingLetsTheRightPasswordBeTried()
+	{
+		Ui.Run(() =>
+		{
+			Fill(Message("Only"));
+			using (FormMain form = Open())
+			{
+				Ui.Find<TextBox>(form, "textBoxPop3Password").Text = "wrong";
+				List(form);
+				Assert.Single(Ui.Messages);
+				Ui.Messages.Clear();
+				Ui.Find<TextBox>(form, "textBoxPop3Password").Text = "secret";
+				Assert.Single(List(form).Items);
+				Assert.Empty(Ui.Messages);
 			}
 		});
 	}

@@ -78,16 +78,28 @@ Public Class SmtpDemo1Tests
     End Sub
 
     <Fact>
-    Public Sub SendsTheBodyAsHtml()
+    Public Sub SendsPlainThenHtmlThenPlainWithoutTheOtherBody()
         Ui.Run(Sub()
                    Using form As New FormMain()
                        Dim subject = Fill(form, "127.0.0.1", "user2@security.test")
+                       Send(form)
+                       Assert.Null(Mailbox.Arrived("user2", subject).HtmlBody)
+
+                       Ui.Find(Of TextBox)(form, "textBoxSubject").Text = subject & " html"
                        Ui.Find(Of TextBox)(form, "textBoxBody").Text = "<p>Hello <b>HTML</b></p>"
                        Ui.Find(Of CheckBox)(form, "checkBoxHTML").Checked = True
                        Send(form)
-                       Dim m = Mailbox.Arrived("user2", subject)
+                       Dim m = Mailbox.Arrived("user2", subject & " html")
                        Assert.Equal("<p>Hello <b>HTML</b></p>", m.HtmlBody.TrimEnd())
                        Assert.Null(m.TextBody)
+
+                       Ui.Find(Of TextBox)(form, "textBoxSubject").Text = subject & " plain"
+                       Ui.Find(Of TextBox)(form, "textBoxBody").Text = "Hello"
+                       Ui.Find(Of CheckBox)(form, "checkBoxHTML").Checked = False
+                       Send(form)
+                       m = Mailbox.Arrived("user2", subject & " plain")
+                       Assert.Equal("Hello", m.TextBody.TrimEnd())
+                       Assert.Null(m.HtmlBody)
                    End Using
                End Sub)
     End Sub

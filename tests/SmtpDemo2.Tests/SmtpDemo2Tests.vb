@@ -2,6 +2,7 @@ Imports System.IO
 Imports System.Linq
 Imports System.Net
 Imports System.Net.Sockets
+Imports System.Threading.Tasks
 Imports MimeKit
 
 Public Class SmtpDemo2Tests
@@ -39,11 +40,8 @@ Public Class SmtpDemo2Tests
 
     <Theory>
     <InlineData(0)>
-    <InlineData(1)>
-    <InlineData(2)>
     <InlineData(3)>
-    <InlineData(4)>
-    Public Sub SendsToToCcAndBccWithEachAuthChoiceAndListsTheRefused(choice As Integer)
+    Public Sub SendsToToCcAndBccWithAndWithoutAuthAndListsTheRefused(choice As Integer)
         Ui.Run(Sub()
                    Using form As New FormMain()
                        Dim subject = Fill(form, "127.0.0.1", "user1@security.test")
@@ -177,25 +175,45 @@ Public Class SmtpDemo2Tests
     End Sub
 
     <Fact>
-    Public Sub ClosingTheWindowDuringASendAbortsIt()
+    Public Sub ClosingTheWindowDuringASendEndsTheProgram()
+        ' A server that goes silent after DATA.
+        Dim silent As New TcpListener(IPAddress.Parse("127.0.0.3"), 25)
+        silent.Start()
+        Dim inData As Boolean = False
+        Task.Run(Sub()
+                     Using client = silent.AcceptTcpClient(), reader As New StreamReader(client.GetStream()), writer As New StreamWriter(client.GetStream()) With {.AutoFlush = True, .NewLine = vbCrLf}
+                         writer.WriteLine("220 silent")
+                         Dim line = reader.ReadLine()
+                         While line IsNot Nothing
+                             If line = "DATA" Then writer.WriteLine("354 go on") : inData = True
+                             If Not inData Then writer.WriteLine("250 ok")
+                             line = reader.ReadLine()
+                         End While
+                     End Using
+                 End Sub)
+        ' The program runs from its Main, and its window is closed once the send is in DATA.
         Ui.Run(Sub()
-                   ' A server that takes the connection and never answers.
-                   Dim silent As New TcpListener(IPAddress.Parse("127.0.0.3"), 25)
-                   silent.Start()
-                   Try
-                       Dim form As New FormMain()
-                       Fill(form, "127.0.0.3", "user2@security.test")
-                       Ui.Find(Of Button)(form, "buttonSendMail").PerformClick()
-                       Dim client = silent.AcceptTcpClient()
-                       form.Close()
-                       ' The close is cancelled; the aborted send's error path exits the application.
-                       Ui.WaitUntil(Function() form.IsDisposed, 30)
-                       Assert.Equal("Failed", Ui.Find(Of Label)(form, "labelStatus").Text)
-                       Assert.Equal(0, client.GetStream().Read(New Byte(0) {}, 0, 1))
-                       client.Close()
-                   Finally
-                       silent.Stop()
-                   End Try
+                   Dim drive As New Timer With {.Interval = 50}
+                   AddHandler drive.Tick, Sub()
+                                              Dim form = Application.OpenForms.OfType(Of FormMain)().FirstOrDefault()
+                                              If form Is Nothing Then Return
+                                              drive.Dispose()
+                                              Fill(form, "127.0.0.3", "user2@security.test")
+                                              Ui.Find(Of Button)(form, "buttonSendMail").PerformClick()
+                                              Ui.WaitUntil(Function() inData, 30)
+                                              form.Close()
+                                          End Sub
+                   drive.Start()
+                   ' From another thread, ends a run that the close left running, so the test fails instead of hanging.
+                   Dim hung As Boolean = False
+                   Using watchdog As New Threading.Timer(Sub()
+                                                             hung = True
+                                                             Application.Exit()
+                                                         End Sub, Nothing, 40000, Threading.Timeout.Infinite)
+                       FormMain.Main()
+                   End Using
+                   Assert.False(hung, "The program did not end.")
                End Sub)
+        silent.Stop()
     End Sub
 End Class

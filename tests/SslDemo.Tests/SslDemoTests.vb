@@ -5,6 +5,8 @@ Imports Xunit
 Public Class SslDemoTests
     Public Sub New()
         TrialKey.Ensure()
+        ' As at a program start: no key typed yet, so the stored one counts.
+        MailBee.Global.LicenseKey = ""
     End Sub
 
     Private Shared Sub SetText(form As FormMain, name As String, text As String)
@@ -48,6 +50,19 @@ Public Class SslDemoTests
                     Dim got As MimeMessage = Arrived("Sent " & startTls & auth)
                     Assert.Equal("ann@security.test", got.From.Mailboxes.Single().Address)
                     Assert.Equal("Hello over TLS", got.TextBody.Trim())
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AWrongKeyTypedForASendIsRefused()
+        Ui.Run(
+            Sub()
+                Using form As New FormMain()
+                    form.Show()
+                    SetText(form, "textBoxLicenseKey", "MN110-0123456789ABCDEF0123456789AB-CDEF")
+                    Send(form, "Wrong key", False, False)
+                    Assert.Equal({"The license key is invalid."}, Ui.Messages)
                 End Using
             End Sub)
     End Sub

@@ -67,9 +67,10 @@ namespace MailBee.SmtpMail
 			return result;
 		}
 
-		/// <summary>Sends the message; True once at least one recipient took it.</summary>
+		/// <summary>Sends the message; True once at least one recipient took it. The key set by then is checked too.</summary>
 		public bool Send()
 		{
+			Global.CheckLicense(Global.LicenseKey, SaveKeyWinApp.ProductsMask.Smtp);
 			abort = new CancellationTokenSource();
 			lock (refused)
 				refused.Clear();
