@@ -113,6 +113,19 @@ Public Class FormMainTests
 	End Sub
 
 	<Fact>
+	Public Sub AnEmptyFileBoxInSelectStoreShowsTheError()
+		Ui.Run(Sub()
+			Dim form As FormMain = NewForm("user8@security.test")
+			OnDialog(Of SelectStore)(Sub(ss)
+				Ui.Find(Of RadioButton)(ss, "radioButtonSelectFromFile").Checked = True
+				Click(ss, "buttonOk")
+			End Sub)
+			Click(form, "buttonDecryptUsing")
+			Assert.Contains(Ui.Messages, Function(m) m.StartsWith("The PFX file could not be opened"))
+		End Sub)
+	End Sub
+
+	<Fact>
 	Public Sub ManualSelectionLoadsAPfxAfterAWrongPasswordHint()
 		Ui.Run(Sub()
 			Dim form As FormMain = NewForm("user8@security.test")

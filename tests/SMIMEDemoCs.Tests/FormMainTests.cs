@@ -134,6 +134,22 @@ public class FormMainTests
 	}
 
 	[Fact]
+	public void AnEmptyFileBoxInSelectStoreShowsTheError()
+	{
+		Ui.Run(() =>
+		{
+			FormMain form = NewForm();
+			OnDialog<SelectStore>(ss =>
+			{
+				Ui.Find<RadioButton>(ss, "radioButtonSelectFromFile").Checked = true;
+				Click(ss, "buttonOk");
+			});
+			Click(form, "buttonDecryptUsing");
+			Assert.Contains(Ui.Messages, m => m.StartsWith("The PFX file could not be opened"));
+		});
+	}
+
+	[Fact]
 	public void ManualSelectionLoadsAPfxAfterAWrongPasswordHint()
 	{
 		Ui.Run(() =>

@@ -87,11 +87,11 @@ namespace MailBee.Security
 				using (Stream s = System.IO.File.OpenRead(fileName))
 					store.Load(s, (password ?? string.Empty).ToCharArray());
 			}
-			catch (IOException ex)
+			catch (Exception ex) when (ex is IOException || ex is ArgumentException || ex is UnauthorizedAccessException || ex is NotSupportedException)
 			{
 				// ERROR_INVALID_PASSWORD (86) for a MAC that does not match, as the system reports it
 				throw new MailBeeCertificateStoreWin32Exception("The PFX file could not be opened: " + ex.Message,
-					ex is FileNotFoundException || ex is DirectoryNotFoundException ? 2 : 86);
+					ex is IOException && !(ex is FileNotFoundException || ex is DirectoryNotFoundException) ? 86 : 2);
 			}
 			var result = new List<Certificate>();
 			foreach (string alias in store.Aliases)
