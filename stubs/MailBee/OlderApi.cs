@@ -226,11 +226,14 @@ namespace MailBee
 		public void Verify()
 		{
 			MessageVerificationFlags flags = MessageVerificationFlags.None;
-			if (Run(41, () => flags = SmimeCore.Verify(Message.ToMime(), Enumerable.Empty<Certificate>())) && flags != MessageVerificationFlags.None)
+			MimeMessage content = null;
+			if (Run(41, () => flags = SmimeCore.Verify(Message.ToMime(), Enumerable.Empty<Certificate>(), out content)) && flags != MessageVerificationFlags.None)
 			{
 				SMIMEError = 41;
 				SMIMESpecificError = (int)flags;
 			}
+			if (content != null)
+				Message = MessageClass.FromMime(content);
 		}
 
 		private bool Run(int failure, Action work)

@@ -113,6 +113,20 @@ Public Class FormMainTests
 	End Sub
 
 	<Fact>
+	Public Sub AnOpaqueSignedMessageIsVerifiedAndItsContentShown()
+		Ui.Run(Sub()
+			Dim form As FormMain = NewForm("user8@security.test")
+			Assert.Contains("Verification successful", DropOpaqueSigned("s/x/x/"))
+			GetLastEmail(form)
+			Assert.Equal("Valid", Ui.Find(Of Label)(form, "labelSignature").Text)
+			Assert.Equal("Hello opaque", Ui.Find(Of TextBox)(form, "textBoxIncomingMailBody").Text.TrimEnd())
+			Assert.Contains("Verification failure", DropOpaqueSigned("s/opaque/opaquf/"))
+			GetLastEmail(form)
+			Assert.Equal("MessageTampered", Ui.Find(Of Label)(form, "labelSignature").Text)
+		End Sub)
+	End Sub
+
+	<Fact>
 	Public Sub AnEmptyFileBoxInSelectStoreShowsTheError()
 		Ui.Run(Sub()
 			Dim form As FormMain = NewForm("user8@security.test")

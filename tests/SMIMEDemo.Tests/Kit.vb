@@ -41,6 +41,16 @@ Public Module Kit
 		Return Shell(input & "openssl smime -verify -CAfile " & Certs & "/ca.pem")
 	End Function
 
+	''' <summary>Puts into user9's mailbox a message openssl signs in opaque form, sed run on its signed data; gives openssl's check.</summary>
+	Public Function DropOpaqueSigned(sed As String) As String
+		ClearMailbox("user9")
+		Dim file As String = Boxes & "user9/Maildir/tmp/opaque"
+		Shell("(printf ""From: user8@security.test\nTo: user9@security.test\nSubject: Opaque\nContent-Type: application/pkcs7-mime; smime-type=signed-data; name=smime.p7m\nContent-Transfer-Encoding: base64\n\n""; echo Hello opaque | openssl smime -sign -nodetach -text -signer " & Certs & "/user8.pem -inkey " & Certs & "/user8.key -outform DER | sed " & sed & " | base64) > " & file)
+		Dim check As String = OpensslVerify(file, False)
+		IO.File.Move(file, Boxes & "user9/Maildir/new/opaque." & Date.Now.Ticks)
+		Return check
+	End Function
+
 	''' <summary>Runs the action on the next dialog of type T once it shows (ShowDialog blocks the caller).</summary>
 	Public Sub OnDialog(Of T As Form)(action As Action(Of T))
 		Dim timer As New Timer With {.Interval = 50}

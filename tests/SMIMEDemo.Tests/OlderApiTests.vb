@@ -72,6 +72,21 @@ Public Class OlderApiTests
 	End Sub
 
 	<Fact>
+	Public Sub AnOpaqueSignedMessageIsVerifiedAndItsContentShown()
+		Ui.Run(Sub()
+			Dim form As SMIME_Demo.FormMain = NewForm()
+			Assert.Contains("Verification successful", DropOpaqueSigned("s/x/x/"))
+			Click(form, "buttonGetLastEmail")
+			Assert.Equal("Valid", Ui.Find(Of Label)(form, "labelSignature").Text)
+			Assert.Equal("Hello opaque", Ui.Find(Of TextBox)(form, "textBoxPOP3Body").Text.TrimEnd())
+			Assert.Contains("Verification failure", DropOpaqueSigned("s/opaque/opaquf/"))
+			Click(form, "buttonGetLastEmail")
+			Assert.Equal("Invalid", Ui.Find(Of Label)(form, "labelSignature").Text)
+			Assert.Equal({"The message has incorrect digital signature. SMIMEError = 41, SMIMESpecificError = 1"}, Ui.Messages)
+		End Sub)
+	End Sub
+
+	<Fact>
 	Public Sub AnEmptyMailboxSaysSo()
 		Ui.Run(Sub()
 			ClearMailbox("user9")

@@ -70,6 +70,18 @@ public class FormMainTests
 		return Directory.GetFiles(Box + "/new")[0];
 	}
 
+	/// <summary>Puts into user9's mailbox a message openssl signs in opaque form, sed run on its signed data; gives openssl's check.</summary>
+	static string DropOpaqueSigned(string sed)
+	{
+		foreach (string f in Directory.GetFiles(Box, "*", SearchOption.AllDirectories).Where(f => f.Contains("/new/") || f.Contains("/cur/")))
+			File.Delete(f);
+		Shell("(printf \"From: user8@security.test\\nTo: user9@security.test\\nSubject: Opaque\\nContent-Type: application/pkcs7-mime; smime-type=signed-data; name=smime.p7m\\nContent-Transfer-Encoding: base64\\n\\n\"; echo Hello opaque | openssl smime -sign -nodetach -text -signer "
+			+ Certs + "/user8.pem -inkey " + Certs + "/user8.key -outform DER | sed " + sed + " | base64) > " + Box + "/tmp/opaque");
+		string check = Shell("openssl smime -verify -CAfile " + Certs + "/ca.pem -in " + Box + "/tmp/opaque");
+		File.Move(Box + "/tmp/opaque", Box + "/new/opaque." + DateTime.Now.Ticks);
+		return check;
+	}
+
 	static void GetLastEmail(FormMain form)
 	{
 		Click(form, "buttonGetLastEmail");
@@ -130,6 +142,22 @@ public class FormMainTests
 			GetLastEmail(form);
 			Assert.Equal("MessageTampered", Text(form, "labelSignature"));
 			Assert.Equal(Color.Red, Ui.Find<Label>(form, "labelSignature").ForeColor);
+		});
+	}
+
+	[Fact]
+	public void AnOpaqueSignedMessageIsVerifiedAndItsContentShown()
+	{
+		Ui.Run(() =>
+		{
+			FormMain form = NewForm();
+			Assert.Contains("Verification successful", DropOpaqueSigned("s/x/x/"));
+			GetLastEmail(form);
+			Assert.Equal("Valid", Text(form, "labelSignature"));
+			Assert.Equal("Hello opaque", Text(form, "textBoxIncomingMailBody").TrimEnd());
+			Assert.Contains("Verification failure", DropOpaqueSigned("s/opaque/opaquf/"));
+			GetLastEmail(form);
+			Assert.Equal("MessageTampered", Text(form, "labelSignature"));
 		});
 	}
 

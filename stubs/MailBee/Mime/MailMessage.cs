@@ -87,7 +87,7 @@ namespace MailBee.Mime
 		}
 
 		/// <summary>Takes the fields, bodies and attachments of the MIME message.</summary>
-		private void ReadFrom(MimeMessage message)
+		internal void ReadFrom(MimeMessage message)
 		{
 			Source = message;
 			From.SetFrom(message.From.Mailboxes.FirstOrDefault());

@@ -74,7 +74,11 @@ namespace MailBee.Security
 		public VerificationResult Verify(MailMessage message, MessageVerificationFlags flags, CertificateStore extraCertificates)
 		{
 			var extra = extraCertificates == null ? Enumerable.Empty<Certificate>() : extraCertificates.Certificates;
-			return new VerificationResult { VerificationResult = SmimeCore.Verify(message.Source ?? message.ToMimeMessage(), extra) & flags };
+			MimeMessage content;
+			var result = new VerificationResult { VerificationResult = SmimeCore.Verify(message.Source ?? message.ToMimeMessage(), extra, out content) & flags };
+			if (content != null)
+				message.ReadFrom(content);
+			return result;
 		}
 	}
 
@@ -171,10 +175,11 @@ namespace MailBee.Security
 			}
 		}
 
-		internal static MessageVerificationFlags Verify(MimeMessage m, IEnumerable<Certificate> extra)
+		internal static MessageVerificationFlags Verify(MimeMessage m, IEnumerable<Certificate> extra, out MimeMessage content)
 		{
 			var signed = m.Body as MultipartSigned;
-			if (signed == null)
+			content = null;
+			if (!IsSigned(m))
 				return MessageVerificationFlags.MessageTampered;
 			var result = MessageVerificationFlags.None;
 			using (var ctx = new Context())
@@ -182,7 +187,9 @@ namespace MailBee.Security
 				DigitalSignatureCollection signatures;
 				try
 				{
-					signatures = signed.Verify(ctx);
+					MimeEntity entity = null;
+					signatures = signed != null ? signed.Verify(ctx) : ((ApplicationPkcs7Mime)m.Body).Verify(ctx, out entity);
+					content = entity == null ? null : WithBody(m, entity);
 				}
 				catch (Exception)
 				{
