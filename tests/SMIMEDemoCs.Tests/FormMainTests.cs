@@ -57,11 +57,17 @@ public class FormMainTests
 		return form;
 	}
 
-	/// <summary>Signs and/or encrypts with the certificates found by address, sends, and returns the delivered file.</summary>
-	static string Send(FormMain form, bool sign, bool encrypt)
+	/// <summary>Empties the new and cur folders of user9.</summary>
+	static void ClearBox()
 	{
 		foreach (string f in Directory.GetFiles(Box, "*", SearchOption.AllDirectories).Where(f => f.Contains("/new/") || f.Contains("/cur/")))
 			File.Delete(f);
+	}
+
+	/// <summary>Signs and/or encrypts with the certificates found by address, sends, and returns the delivered file.</summary>
+	static string Send(FormMain form, bool sign, bool encrypt)
+	{
+		ClearBox();
 		Ui.Find<CheckBox>(form, "checkBoxSign").Checked = sign;
 		Ui.Find<CheckBox>(form, "checkBoxEncrypt").Checked = encrypt;
 		Click(form, "buttonSend");
@@ -73,8 +79,7 @@ public class FormMainTests
 	/// <summary>Puts into user9's mailbox a message openssl signs in opaque form, sed run on its signed data; gives openssl's check.</summary>
 	static string DropOpaqueSigned(string sed)
 	{
-		foreach (string f in Directory.GetFiles(Box, "*", SearchOption.AllDirectories).Where(f => f.Contains("/new/") || f.Contains("/cur/")))
-			File.Delete(f);
+		ClearBox();
 		Shell("(printf \"From: user8@security.test\\nTo: user9@security.test\\nSubject: Opaque\\nContent-Type: application/pkcs7-mime; smime-type=signed-data; name=smime.p7m\\nContent-Transfer-Encoding: base64\\n\\n\"; echo Hello opaque | openssl smime -sign -nodetach -text -signer "
 			+ Certs + "/user8.pem -inkey " + Certs + "/user8.key -outform DER | sed " + sed + " | base64) > " + Box + "/tmp/opaque");
 		string check = Shell("openssl smime -verify -CAfile " + Certs + "/ca.pem -in " + Box + "/tmp/opaque");
