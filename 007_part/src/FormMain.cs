@@ -319,8 +319,7 @@ public class FormMain : System.Windows.Forms.Form
 	}
 
 	/// <summary>
-	/// Counts per message received during the header download; the count is never reset between
-	/// listings.
+	/// Counts per message received during the header download; each listing starts it at 0.
 	/// </summary>
 	private void OnMessageDownloaded(object sender, Pop3MessageDownloadedEventArgs e)
 	{
@@ -331,15 +330,14 @@ public class FormMain : System.Windows.Forms.Form
 
     private async void buttonGetMailList_Click(object sender, System.EventArgs e)
     {
+        bool Initialized = InitializeMailBee();
+        if (! Initialized) return;
+
         this.buttonGetMailList.Enabled = false;
         this.checkBoxNewerFirst.Enabled = false;
         this.listViewMsgs.Enabled = false;
         this.listViewMsgs.Items.Clear();
         Pop3MessageInfoCollection info = null;
-        
-        // On failure the controls disabled above stay disabled.
-        bool Initialized = InitializeMailBee();
-        if (! Initialized) return;
 
         pop.ServerHost = textBoxPop3Server.Text;
         pop.UserName = textBoxPop3User.Text;
@@ -368,8 +366,8 @@ public class FormMain : System.Windows.Forms.Form
             msgCountTotal = pop.MessageCount;
             if (pop.MessageCount > 0)
             {
-                // The handler is added on every click that finds messages, so a second listing
-                // raises it twice per message and the counter overshoots.
+                // The handler is attached only for this download and removed right after it.
+                msgCountDownloaded = 0;
                 pop.MessageDownloaded += new Pop3MessageDownloadedEventHandler(OnMessageDownloaded);
                 labelStatus.Text = "Downloading message headers list, approx. 0 of "  + 
                     pop.MessageCount + " received"; Application.DoEvents();
@@ -379,6 +377,7 @@ public class FormMain : System.Windows.Forms.Form
                     info = await pop.DownloadMessageHeadersAsync(pop.MessageCount, 1, true);
                 else
                     info = await pop.DownloadMessageHeadersAsync(1, pop.MessageCount, true);
+                pop.MessageDownloaded -= new Pop3MessageDownloadedEventHandler(OnMessageDownloaded);
                 labelStatus.Text = ""; Application.DoEvents();
                 // Reset just before filling so only a close during FillMessageList stops it; a
                 // close during the awaits above surfaces as a MailBee exception instead.

@@ -83,16 +83,16 @@ Partial Public Class FormMain
 
 
 	Private Async Sub buttonSend_Click(ByVal sender As Object, ByVal e As EventArgs) Handles buttonSend.Click
-		' A new Smtp is created per send, so the TlsStarted handler is never attached twice to the
-		' same object.
-		mailer = New Smtp()
-		If checkBoxUsePowerup.Checked Then
-			AddHandler mailer.TlsStarted, AddressOf smtp_TlsStarted
-		End If
-
 		Try
 			' Set your license key.
 			MailBee.Global.LicenseKey = textBoxLicenseKey.Text
+
+			' A new Smtp is created per send, after the key is set, so the TlsStarted handler is
+			' never attached twice to the same object.
+			mailer = New Smtp()
+			If checkBoxUsePowerup.Checked Then
+				AddHandler mailer.TlsStarted, AddressOf smtp_TlsStarted
+			End If
 
 			' Specify an SMTP server that accepts, and knows how to properly handle and redirect,
 			' messages sent from your IP address. 

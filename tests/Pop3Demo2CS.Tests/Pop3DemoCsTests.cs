@@ -1,7 +1,9 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Reflection;
+using System.Text.RegularExpressions;
 using System.Windows.Forms;
 using MailKit;
 using MailKit.Net.Imap;
@@ -134,6 +136,45 @@ public class Pop3DemoCsTests
 				Ui.Find<TextBox>(form, "textBoxPop3Password").Text = "secret";
 				Assert.Single(List(form).Items);
 				Assert.Empty(Ui.Messages);
+			}
+		});
+	}
+
+	[Fact]
+	public void AWrongKeyIsShownThenAnEmptyKeyBoxLists()
+	{
+		Ui.Run(() =>
+		{
+			Fill(Message("Only"));
+			using (FormMain form = Open())
+			{
+				Ui.Find<TextBox>(form, "textBoxKey").Text = "abc";
+				List(form);
+				Assert.Equal(new[] { "The license key is invalid." }, Ui.Messages);
+				Ui.Messages.Clear();
+				Ui.Find<TextBox>(form, "textBoxKey").Text = "";
+				Assert.Single(List(form).Items);
+				Assert.Empty(Ui.Messages);
+			}
+		});
+	}
+
+	[Fact]
+	public void ASecondListingCountsNoMoreThanTheMailboxHolds()
+	{
+		Ui.Run(() =>
+		{
+			Fill(Message("One"), Message("Two"), Message("Three"));
+			using (FormMain form = Open())
+			{
+				var counts = new List<string>();
+				Label status = Ui.Find<Label>(form, "labelStatus");
+				status.TextChanged += (s, e) => counts.Add(status.Text);
+				List(form);
+				List(form);
+				Assert.Contains("Downloading message headers list, approx. 3 of 3 received", counts);
+				Assert.All(counts.Select(t => Regex.Match(t, @"approx\. (\d+) of (\d+)")).Where(m => m.Success),
+					m => Assert.True(int.Parse(m.Groups[1].Value) <= int.Parse(m.Groups[2].Value), m.Value));
 			}
 		});
 	}

@@ -55,14 +55,20 @@ Public Class SslDemoTests
     End Sub
 
     <Fact>
-    Public Sub AWrongKeyTypedForASendIsRefused()
+    Public Sub AWrongKeyIsRefusedThenASendWithTheKeyBoxEmptyArrives()
         Ui.Run(
             Sub()
+                Fill()
                 Using form As New FormMain()
                     form.Show()
                     SetText(form, "textBoxLicenseKey", "MN110-0123456789ABCDEF0123456789AB-CDEF")
                     Send(form, "Wrong key", False, False)
                     Assert.Equal({"The license key is invalid."}, Ui.Messages)
+                    Ui.Messages.Clear()
+                    SetText(form, "textBoxLicenseKey", "")
+                    Send(form, "After the wrong key", False, False)
+                    Assert.Equal({"Send process has been completed."}, Ui.Messages)
+                    Assert.Equal("Hello over TLS", Arrived("After the wrong key").TextBody.Trim())
                 End Using
             End Sub)
     End Sub
