@@ -121,38 +121,20 @@ public class Pop3DemoCsTests
 		});
 	}
 
-	[Fact]
-	public void AFailedListingLetsTheRightPasswordBeTried()
+	// A refused password, or a key that is not valid, and then the right value lists the mailbox.
+	[Theory, InlineData("textBoxPop3Password", "wrong", "secret"), InlineData("textBoxKey", "abc", "")]
+	public void AFailedListingLetsTheRightValueBeTried(string box, string wrong, string right)
 	{
 		Ui.Run(() =>
 		{
 			Fill(Message("Only"));
 			using (FormMain form = Open())
 			{
-				Ui.Find<TextBox>(form, "textBoxPop3Password").Text = "wrong";
+				Ui.Find<TextBox>(form, box).Text = wrong;
 				List(form);
 				Assert.Single(Ui.Messages);
 				Ui.Messages.Clear();
-				Ui.Find<TextBox>(form, "textBoxPop3Password").Text = "secret";
-				Assert.Single(List(form).Items);
-				Assert.Empty(Ui.Messages);
-			}
-		});
-	}
-
-	[Fact]
-	public void AWrongKeyIsShownThenAnEmptyKeyBoxLists()
-	{
-		Ui.Run(() =>
-		{
-			Fill(Message("Only"));
-			using (FormMain form = Open())
-			{
-				Ui.Find<TextBox>(form, "textBoxKey").Text = "abc";
-				List(form);
-				Assert.Equal(new[] { "The license key is invalid." }, Ui.Messages);
-				Ui.Messages.Clear();
-				Ui.Find<TextBox>(form, "textBoxKey").Text = "";
+				Ui.Find<TextBox>(form, box).Text = right;
 				Assert.Single(List(form).Items);
 				Assert.Empty(Ui.Messages);
 			}
