@@ -46,17 +46,22 @@ Partial Public Class FormMain
             Return
         End If
 
-        If Me.radioButtonSaveFile.Checked Then
-            If Me.saveFileDialogEml.ShowDialog() = DialogResult.OK Then
-                Me.conv.MsgToEml(Me.textBoxFromMsg.Text, Me.saveFileDialogEml.FileName)
-                MessageBox.Show("Conversion completed")
+        Try
+            If Me.radioButtonSaveFile.Checked Then
+                If Me.saveFileDialogEml.ShowDialog() = DialogResult.OK Then
+                    Me.conv.MsgToEml(Me.textBoxFromMsg.Text, Me.saveFileDialogEml.FileName)
+                    MessageBox.Show("Conversion completed")
+                End If
+            Else
+                ' Show Source converts in memory and writes no file.
+                Dim msg As MailBee.Mime.MailMessage = Me.conv.MsgToMailMessage(Me.textBoxFromMsg.Text)
+                Using dialog As New FormViewMsg(msg)
+                    dialog.ShowDialog()
+                End Using
             End If
-        Else
-            ' Show Source converts in memory and writes no file.
-            Dim msg As MailBee.Mime.MailMessage = Me.conv.MsgToMailMessage(Me.textBoxFromMsg.Text)
-            Dim dialog As New FormViewMsg(msg)
-            dialog.ShowDialog()
-        End If
+        Catch ex As MailBeeException
+            MessageBox.Show(ex.Message, "Error")
+        End Try
     End Sub
 
     Private Sub buttonConvertFromEmlToMsg_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles buttonConvertFromEmlToMsg.Click
@@ -65,8 +70,12 @@ Partial Public Class FormMain
         End If
 
         If Me.saveFileDialogMsg.ShowDialog() = DialogResult.OK Then
-            Me.conv.EmlToMsg(Me.textBoxFromEml.Text, Me.saveFileDialogMsg.FileName)
-            MessageBox.Show("Conversion completed")
+            Try
+                Me.conv.EmlToMsg(Me.textBoxFromEml.Text, Me.saveFileDialogMsg.FileName)
+                MessageBox.Show("Conversion completed")
+            Catch ex As MailBeeException
+                MessageBox.Show(ex.Message, "Error")
+            End Try
         End If
     End Sub
 

@@ -157,6 +157,24 @@ Public Class ConvertTests
     End Sub
 
     <Fact>
+    Public Sub AnInvalidOrMissingFileShowsTheError()
+        Ui.Run(
+            Sub()
+                Using form As New FormMain()
+                    form.Show()
+                    Dim bad As String = Path.Combine(dir, "bad.eml")
+                    File.WriteAllText(bad, "no message")
+                    EmlToMsg(form, bad)
+                    Ui.Find(Of TextBox)(form, "textBoxFromMsg").Text = Path.Combine(dir, "none.msg")
+                    Ui.Files.Enqueue(Path.Combine(dir, "none.eml"))
+                    Ui.Find(Of Button)(form, "buttonConvertFromMsgToEml").PerformClick()
+                    Assert.Equal(2, Ui.Messages.Count)
+                    Assert.All(Ui.Messages, Sub(m) Assert.StartsWith("The message could not be converted: ", m))
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub WrongKeyIsRefusedAndButtonsNeedAPath()
         Ui.Run(
             Sub()
