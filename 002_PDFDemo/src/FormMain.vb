@@ -75,6 +75,8 @@ Public Partial Class FormMain
 			MessageBox.Show("Conversion completed")
 		Catch ex As MailBee.MailBeeException
 			MessageBox.Show(ex.Message, "Error")
+		Catch ex As UriFormatException
+			MessageBox.Show(ex.Message, "Error")
 		End Try
 	End Sub
 

@@ -208,12 +208,14 @@ public class PdfDemoTests : IDisposable
 		});
 	}
 
-	[Fact]
-	public void AMissingHtmlFileShowsTheErrorAndWritesNoPdf()
+	[Theory]
+	[InlineData("radioButtonFromFile", "textBoxHtmlFilePath", "missing.html", "Could not read the HTML file")]
+	[InlineData("radioButtonFromUrl", "textBoxHtmlUrl", "www.security.test/page.html", "Invalid URI")]
+	public void ASourceThatCannotBeReadShowsTheErrorAndWritesNoPdf(string radio, string box, string source, string expected)
 	{
 		Ui.Run(() =>
 		{
-			Assert.StartsWith("Could not read the HTML file", Convert("radioButtonFromFile", "textBoxHtmlFilePath", Path.Combine(dir, "missing.html")));
+			Assert.StartsWith(expected, Convert(radio, box, source));
 			Assert.False(File.Exists(Path.Combine(dir, "out.pdf")));
 		});
 	}

@@ -81,6 +81,10 @@ public partial class FormMain : Form {
 		{
 			MessageBox.Show(ex.Message, "Error");
 		}
+		catch (UriFormatException ex)
+		{
+			MessageBox.Show(ex.Message, "Error");
+		}
 
 	}
 
