@@ -137,13 +137,10 @@ Partial Public Class CertSearch
             ' click.
             Me._resultCertificates.Clear()
             For Each item As ListViewItem In listViewSearchResult.SelectedItems
-                ' Column 2 holds the email address, as built in UpdateOutputResults. Rows are
-                ' mapped back to certificates by that text alone, so every loaded certificate
-                ' sharing the address is added, even ones hidden from the list.
-                Dim certEmail As String = item.SubItems(2).Text
+                ' Each row's Tag holds the certificate it was built from in UpdateOutputResults.
                 For Each cert As Certificate In Me._searchResults
-                    ' compare the certificate email with the ListView item email - both of type string 
-                    If certEmail = cert.EmailAddress Then
+                    ' compare the certificate with the one the ListView item was built from
+                    If cert Is item.Tag Then
                         Me._resultCertificates.Add(cert)
                     End If
                 Next
@@ -193,10 +190,11 @@ Partial Public Class CertSearch
 
         For Each cert As Certificate In Me._searchResults
 
-            ' The column order here must match the headers and the index read in buttonOk_Click.
+            ' The column order here must match the headers.
             Dim listString As String() = {cert.IssuedTo, cert.IssuedBy, cert.EmailAddress, CStr(IIf(cert.HasPrivateKey, "Yes", "No"))}
 
             Dim item As New ListViewItem(listString)
+            item.Tag = cert
 
             ' Add an item to the listview control if HideCertWithoutPrivateKey checkbox is not checked or listView item is certificate with private key
             If Not (Me.checkBoxHideCertWithoutPrivateKey.Checked = True) Or cert.HasPrivateKey Then

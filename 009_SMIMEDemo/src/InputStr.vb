@@ -41,6 +41,7 @@ Public Class InputStr
 		' 
 		Me.textBoxInput.Location = New System.Drawing.Point(8, 26)
 		Me.textBoxInput.Name = "textBoxInput"
+		Me.textBoxInput.PasswordChar = "*"c
 		Me.textBoxInput.Size = New System.Drawing.Size(216, 20)
 		Me.textBoxInput.TabIndex = 0
 		Me.textBoxInput.Text = ""

@@ -168,6 +168,20 @@ Public Class FormMainTests
 	End Sub
 
 	<Fact>
+	Public Sub ManualSelectionOfOneOfTwoCertificatesOfAnAddressGivesThatOneAlone()
+		Ui.Run(Sub()
+			Dim form As FormMain = NewForm("user8@security.test")
+			Ui.Find(Of CheckBox)(form, "checkBoxManualCertSelect").Checked = True
+			OnDialog(Of CertSearch)(Sub(cs)
+				Ui.Find(Of ListView)(cs, "listViewSearchResult").Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "user8 old").Selected = True
+				Click(cs, "buttonOk")
+			End Sub)
+			Ui.Find(Of CheckBox)(form, "checkBoxEncrypt").Checked = True
+			Assert.Equal("The message will be encrypted with ""user8@security.test"" certificate(s) during sending.", Ui.Messages.Last())
+		End Sub)
+	End Sub
+
+	<Fact>
 	Public Sub ASenderWithoutCertificateCannotSign()
 		Ui.Run(Sub()
 			Dim form As FormMain = NewForm("user1@security.test")

@@ -1,10 +1,11 @@
 #!/bin/bash
 # Test certificates for 009, made once per machine into $1 (default /tmp/smime-certs): a CA
 # (into the user's "Root" store), user8 and user9 with their keys (into "MY", and as .pfx files,
-# password "secret") and their certificates (into "AddressBook", and as .cer files).
+# password "secret") and their certificates (into "AddressBook", and as .cer files), and a second
+# certificate of user8 (Issued To "user8 old") in "AddressBook" only.
 set -e
 D=${1:-/tmp/smime-certs}
-[ -f "$D/done" ] && exit 0
+[ -f "$D/done2" ] && exit 0
 mkdir -p "$D" && cd "$D"
 # Test certificates of an earlier run whose files are gone would be found first: drop them.
 for f in ~/.config/.mono/certs/{My,AddressBook,Trust}/*.cer; do
@@ -24,4 +25,7 @@ for u in user8 user9; do
   certmgr -add -c My $u.cer | grep -q "1 certificate"
   certmgr -add -c AddressBook $u.cer | grep -q "1 certificate"
 done
-touch done
+openssl req -newkey rsa:2048 -nodes -keyout user8old.key -out user8old.csr -subj "/CN=user8 old/emailAddress=user8@security.test" 2>/dev/null
+openssl x509 -req -in user8old.csr -CA ca.pem -CAkey ca.key -CAcreateserial -days 3650 -extfile user8.ext -outform der -out user8old.cer 2>/dev/null
+certmgr -add -c AddressBook user8old.cer | grep -q "1 certificate"
+touch done2

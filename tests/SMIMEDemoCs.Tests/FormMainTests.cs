@@ -208,4 +208,21 @@ public class FormMainTests
 			Assert.Equal("The message will be signed with \"user8@security.test\" certificate during sending.", Ui.Messages.Last());
 		});
 	}
+
+	[Fact]
+	public void ManualSelectionOfOneOfTwoCertificatesOfAnAddressGivesThatOneAlone()
+	{
+		Ui.Run(() =>
+		{
+			FormMain form = NewForm();
+			Ui.Find<CheckBox>(form, "checkBoxManualCertSelect").Checked = true;
+			OnDialog<CertSearch>(cs =>
+			{
+				Ui.Find<ListView>(cs, "listViewSearchResult").Items.Cast<ListViewItem>().First(i => i.Text == "user8 old").Selected = true;
+				Click(cs, "buttonOk");
+			});
+			Ui.Find<CheckBox>(form, "checkBoxEncrypt").Checked = true;
+			Assert.Equal("The message will be encrypted with \"user8@security.test\" certificate(s) during sending.", Ui.Messages.Last());
+		});
+	}
 }

@@ -413,13 +413,11 @@ namespace SMIMEDemo
 				this._resultCertificates.Clear();
 				foreach (ListViewItem item in this.listViewSearchResult.SelectedItems)
 				{
-					// Selected rows are matched back to certificates by the email column only, so
-					// every listed certificate sharing that address is added, including ones
-					// hidden from the list or not selected.
-					string email = item.SubItems[2].Text;
+					// Each selected row is matched back to the certificate it was built from, kept
+					// in its Tag by UpdateOutputResults.
 					foreach (MailBee.Security.Certificate cert in this._searchResults)
 					{
-						if (email == cert.EmailAddress)
+						if (item.Tag == cert)
 							this._resultCertificates.Add(cert);
 					}
 				}
@@ -475,6 +473,7 @@ namespace SMIMEDemo
 			{
 				ListViewItem item = new ListViewItem(new string[]{cert.IssuedTo,cert.IssuedBy,
 								 	 cert.EmailAddress,cert.HasPrivateKey ? "Yes" : "No"});
+				item.Tag = cert;
 				// The filter is applied while listing, so toggling the checkbox needs the list
 				// rebuilt from _searchResults, as its handler does.
 				if (!this.checkBoxHideCertWithoutPrivateKey.Checked || cert.HasPrivateKey)

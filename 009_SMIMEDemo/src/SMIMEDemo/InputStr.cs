@@ -70,6 +70,7 @@ namespace SMIMEDemo
 			// 
 			this.textBoxInput.Location = new System.Drawing.Point(8, 26);
 			this.textBoxInput.Name = "textBoxInput";
+			this.textBoxInput.PasswordChar = '*';
 			this.textBoxInput.Size = new System.Drawing.Size(216, 20);
 			this.textBoxInput.TabIndex = 0;
 			this.textBoxInput.Text = "";

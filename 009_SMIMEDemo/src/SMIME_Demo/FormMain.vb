@@ -243,6 +243,7 @@ Public Class FormMain
 
 						oSMIME.Decrypt()
 						If oSMIME.SMIMEError <> 0 Or oSMIME.SMIMESpecificError <> 0 Then
+							oPop3.Disconnect()
 							DisplayError(oSMIME) : Return
 						End If
 					Else
