@@ -48,7 +48,8 @@ Public Class FormMain
             Else
                 If checkBoxUseAuth.Checked Then
                     mailer.SmtpServers.Add(textBoxSmtpServer.Text, textBoxSmtpUserName.Text, _
-                        textBoxSmtpPassword.Text, AuthenticationMethods.SaslCramMD5 Or AuthenticationMethods.SaslNtlm)
+                        textBoxSmtpPassword.Text, AuthenticationMethods.SaslCramMD5 Or AuthenticationMethods.SaslNtlm Or _
+                        AuthenticationMethods.SaslLogin Or AuthenticationMethods.SaslPlain)
                 Else
                     MessageBox.Show("SMTP authentication is not used. In this mode, most mail servers will allow sending to local recipients only.")
                     mailer.SmtpServers.Add(textBoxSmtpServer.Text)

@@ -1,5 +1,8 @@
 Imports System.IO
 Imports System.Linq
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Threading.Tasks
 Imports MimeKit
 
 Public Class SmtpDemo1Tests
@@ -39,6 +42,48 @@ Public Class SmtpDemo1Tests
                        Assert.Equal("Body of " & subject, Mailbox.Arrived("user2", subject).TextBody.TrimEnd())
                    End Using
                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AuthenticatesWithARelayThatOffersOnlyPlainAndLogin()
+        Dim relay As New TcpListener(IPAddress.Parse("127.0.0.4"), 25)
+        relay.Start()
+        Dim auth As String = Nothing
+        Task.Run(Sub()
+                     Using client = relay.AcceptTcpClient(), reader As New StreamReader(client.GetStream()), writer As New StreamWriter(client.GetStream()) With {.AutoFlush = True, .NewLine = vbCrLf}
+                         writer.WriteLine("220 relay")
+                         Dim line = reader.ReadLine()
+                         While line IsNot Nothing
+                             If line.StartsWith("EHLO") Then
+                                 writer.WriteLine("250-relay" & vbCrLf & "250 AUTH PLAIN LOGIN")
+                             ElseIf line.StartsWith("AUTH") Then
+                                 auth = line : writer.WriteLine("235 ok")
+                             ElseIf line = "DATA" Then
+                                 writer.WriteLine("354 go on")
+                                 Do : line = reader.ReadLine() : Loop Until line = "."
+                                 writer.WriteLine("250 ok")
+                             Else
+                                 writer.WriteLine(If(line = "QUIT", "221 bye", "250 ok"))
+                             End If
+                             line = reader.ReadLine()
+                         End While
+                     End Using
+                 End Sub)
+        Try
+            Ui.Run(Sub()
+                       Using form As New FormMain()
+                           Fill(form, "127.0.0.4", "user2@security.test")
+                           Ui.Find(Of CheckBox)(form, "checkBoxUseAuth").Checked = True
+                           Ui.Find(Of TextBox)(form, "textBoxSmtpUserName").Text = "user1@security.test"
+                           Ui.Find(Of TextBox)(form, "textBoxSmtpPassword").Text = "secret"
+                           Send(form)
+                           Assert.Equal({Sent}, Ui.Messages)
+                           Assert.StartsWith("AUTH PLAIN", auth)
+                       End Using
+                   End Sub)
+        Finally
+            relay.Stop()
+        End Try
     End Sub
 
     <Fact>
