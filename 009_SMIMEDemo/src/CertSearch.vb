@@ -234,16 +234,17 @@ Partial Public Class CertSearch
 
                         ' A .pfx needs a key container name before loading. Cancelling leaves both
                         ' the list and the path box empty.
-                        Dim certKeyContainerNameInput As New InputStr()
-                        ' invalidate previously selected certificate, key container name is required
-                        Me.textBoxCertFile.Text = String.Empty
-                        If certKeyContainerNameInput.ShowDialog() = DialogResult.OK Then
-                            ' get value from the modal dialog
-                            certKeyContainerName = certKeyContainerNameInput.InputValue
-                        Else
-                            ' cancel button clicked, operation cancelled
-                            Exit Sub
-                        End If
+                        Using certKeyContainerNameInput As New InputStr()
+                            ' invalidate previously selected certificate, key container name is required
+                            Me.textBoxCertFile.Text = String.Empty
+                            If certKeyContainerNameInput.ShowDialog() = DialogResult.OK Then
+                                ' get value from the modal dialog
+                                certKeyContainerName = certKeyContainerNameInput.InputValue
+                            Else
+                                ' cancel button clicked, operation cancelled
+                                Exit Sub
+                            End If
+                        End Using
                 End Select
 
                 ' certKeyContainerName stays Nothing for .cer and .p7b files.
@@ -277,12 +278,15 @@ Partial Public Class CertSearch
     End Sub
 
     ''' <summary>
-    ''' Re-filtering happens only in store mode, by repeating the store search. In file mode the
-    ''' handler chain does nothing.
+    ''' In store mode the store search is repeated. In file mode the loaded certificate (its path is
+    ''' shown only then) is listed again.
     ''' </summary>
     Private Sub checkBoxHideCersWithoutPrivateKey_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles checkBoxHideCertWithoutPrivateKey.CheckedChanged
         ' update search results base according to the 'hide certificates without private key' checkbox status
         Me.comboBoxStoreName_SelectedIndexChanged(sender, e)
+        If Me.textBoxCertFile.Text.Length > 0 Then
+            Me.UpdateOutputResults()
+        End If
     End Sub
 
 #End Region

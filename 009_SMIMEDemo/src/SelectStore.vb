@@ -52,13 +52,13 @@ Public Class SelectStore
 				End Select
 			End If
 
-			' buttonOk has DialogResult OK, so the form closes after this handler even when
-			' opening the store fails. ResultStore then keeps its previous value, which is Nothing
-			' on first use.
+			' buttonOk has DialogResult OK. When opening the store fails, the result is reset, so
+			' the dialog does not end with OK and the caller keeps its earlier store.
 			_store = New CertificateStore(searchFrom, searchType, _pfxPassword)
 
 		Catch err As MailBeeException
 			MessageBox.Show(err.Message, "Error")
+			Me.DialogResult = Windows.Forms.DialogResult.None
 		End Try
 	End Sub
 
@@ -111,16 +111,18 @@ Public Class SelectStore
 				Dim inputDlg As InputStr
 				Dim certFileType As CertFileType = CertFileType.Pfx
 				inputDlg = New InputStr()
-				' The path is shown only after a successful load, so OK never opens a file that
-				' failed or was cancelled.
-				textBoxCertFile.Text = String.Empty
+				Using inputDlg
+					' The path is shown only after a successful load, so OK never opens a file that
+					' failed or was cancelled.
+					textBoxCertFile.Text = String.Empty
 
-				If inputDlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
-					_pfxPassword = inputDlg.InputValue
-					Dim cert As New Certificate(openCertFileDialog.FileName, certFileType, _pfxPassword)
-					_certs.Add(cert)
-					textBoxCertFile.Text = openCertFileDialog.FileName
-				End If
+					If inputDlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
+						_pfxPassword = inputDlg.InputValue
+						Dim cert As New Certificate(openCertFileDialog.FileName, certFileType, _pfxPassword)
+						_certs.Add(cert)
+						textBoxCertFile.Text = openCertFileDialog.FileName
+					End If
+				End Using
 				UpdateOutputResults()
 			Catch err As MailBeeException
 				MessageBox.Show(err.Message, "Error")

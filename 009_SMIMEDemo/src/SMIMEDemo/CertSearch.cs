@@ -524,12 +524,14 @@ namespace SMIMEDemo
 							// Cancelling the password prompt returns before the certificate is
 							// loaded; the file box was already cleared so no stale path stays
 							// shown.
-							InputStr enterPassword = new InputStr();
-							this.textBoxCertFile.Text = string.Empty;
-							if (enterPassword.ShowDialog() == DialogResult.OK) 
-								password = enterPassword.InputValue;
-							else
-								return;
+							using (InputStr enterPassword = new InputStr())
+							{
+								this.textBoxCertFile.Text = string.Empty;
+								if (enterPassword.ShowDialog() == DialogResult.OK) 
+									password = enterPassword.InputValue;
+								else
+									return;
+							}
 							break;
 					}
 					MailBee.Security.Certificate outCert = new MailBee.Security.Certificate(this.openCertFileDialog.FileName,
@@ -571,11 +573,14 @@ namespace SMIMEDemo
 		}
 
 		/// <summary>
-		/// Re-runs the store search so the filter applies; in file mode nothing is re-listed.
+		/// Re-runs the store search so the filter applies; in file mode the loaded certificate (its
+		/// path is shown only then) is re-listed.
 		/// </summary>
 		private void checkBoxHideCersWithoutPrivateKey_CheckedChanged(object sender, System.EventArgs e)
 		{
 			this.comboBoxStoreName_SelectedIndexChanged(sender, e);
+			if (this.textBoxCertFile.Text.Length > 0)
+				this.UpdateOutputResults();
 		}
 	}
 }

@@ -263,9 +263,8 @@ namespace SMIMEDemo
 		}
 
 		/// <summary>
-		/// The OK button carries DialogResult.OK, so the dialog closes even when opening the store
-		/// fails here; ResultStore then keeps its earlier value, null if no store was opened
-		/// before.
+		/// The OK button carries DialogResult.OK; when opening the store fails here the result is
+		/// reset, so the dialog does not end with OK and the caller keeps its earlier store.
 		/// </summary>
 		private void buttonOk_Click(object sender, System.EventArgs e)
 		{
@@ -311,6 +310,7 @@ namespace SMIMEDemo
 			catch (MailBeeException ex)
 			{
 				MessageBox.Show(ex.Message, "Error");
+				this.DialogResult = DialogResult.None;
 			}
 		}
 
@@ -372,17 +372,19 @@ namespace SMIMEDemo
 				try 
 				{
 					CertFileType type = CertFileType.PfxFile;
-					InputStr pfxPassword = new InputStr();
-					textBoxCertFile.Text = string.Empty;
-					if (pfxPassword.ShowDialog() == DialogResult.OK)
+					using (InputStr pfxPassword = new InputStr())
 					{
-						// Kept in a field because OK reopens the file as a store with the same
-						// password.
-						_pfxPassword = pfxPassword.InputValue;
-						//	Add the loaded certificate to the certificate collection.
-						Certificate cert = new Certificate(openCertFileDialog.FileName, type, _pfxPassword);
-						_certs.Add(cert);
-						textBoxCertFile.Text = openCertFileDialog.FileName;
+						textBoxCertFile.Text = string.Empty;
+						if (pfxPassword.ShowDialog() == DialogResult.OK)
+						{
+							// Kept in a field because OK reopens the file as a store with the same
+							// password.
+							_pfxPassword = pfxPassword.InputValue;
+							//	Add the loaded certificate to the certificate collection.
+							Certificate cert = new Certificate(openCertFileDialog.FileName, type, _pfxPassword);
+							_certs.Add(cert);
+							textBoxCertFile.Text = openCertFileDialog.FileName;
+						}
 					}
 					UpdateOutputResults();
 				}
