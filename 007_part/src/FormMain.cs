@@ -425,15 +425,23 @@ public class FormMain : System.Windows.Forms.Form
         MailMessage msg = msgs[currentMsgIndex];
         labelStatus.Text = "Downloading the whole message..."; Application.DoEvents();
         pop.MessageDataChunkReceived += new Pop3MessageDataChunkReceivedEventHandler(OnMessageDataChunkReceived);
-        // Headers were downloaded earlier in the same session but then disconnected; this call
-        // needs the connection opened again.
-        MailMessage mailObj = await pop.DownloadEntireMessageAsync(true , msg.Uidl);
-        // The file goes to the process's current directory, and a second save of the same message
-        // uses the same name.
-        String fileName = "message_no_" + mailObj.Uidl + ".eml";
-        labelStatus.Text = "Saving message to file " + fileName + "..."; Application.DoEvents();
-        await mailObj.SaveAsync(fileName);
-        labelStatus.Text = "Message saved to file " + fileName; Application.DoEvents();
+        try
+        {
+            // Headers were downloaded earlier in the same session but then disconnected; passing
+            // true makes this call connect and log in again, and disconnect afterwards.
+            MailMessage mailObj = await pop.DownloadEntireMessageAsync(true , msg.Uidl);
+            // The file goes to the process's current directory, and a second save of the same
+            // message uses the same name.
+            String fileName = "message_no_" + mailObj.Uidl + ".eml";
+            labelStatus.Text = "Saving message to file " + fileName + "..."; Application.DoEvents();
+            await mailObj.SaveAsync(fileName);
+            labelStatus.Text = "Message saved to file " + fileName; Application.DoEvents();
+        }
+        catch(Exception ex) when (ex is MailBeeException || ex is System.IO.IOException || ex is UnauthorizedAccessException)
+        {
+            MessageBox.Show(ex.Message, "Error");
+            labelStatus.Text = "Not Connected...";
+        }
         this.listViewMsgs.Enabled = true;
     }
 	

@@ -85,7 +85,7 @@ public class Pop3DemoCsTests
 	}
 
 	[Fact]
-	public void ListingTwiceThenDoubleClickSavesTheMessageByItsUidl()
+	public void ListingTwiceThenDoubleClickSavesTheMessageByItsUidlOrShowsWhyNot()
 	{
 		Ui.Run(() =>
 		{
@@ -103,7 +103,8 @@ public class Pop3DemoCsTests
 					Assert.Equal(2, view.Items.Count);
 					Assert.True(Ui.Find<CheckBox>(form, "checkBoxNewerFirst").Enabled);
 					view.Items[1].Selected = true;
-					typeof(ListView).GetMethod("OnItemActivate", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(view, new object[] { EventArgs.Empty });
+					Action activate = () => typeof(ListView).GetMethod("OnItemActivate", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(view, new object[] { EventArgs.Empty });
+					activate();
 					Ui.WaitUntil(() => view.Enabled);
 					string file = Directory.GetFiles(dir).Single();
 					Assert.Matches(@"^message_no_\S+\.eml$", Path.GetFileName(file));
@@ -111,6 +112,11 @@ public class Pop3DemoCsTests
 					MimeMessage saved = MimeMessage.Load(file);
 					Assert.Equal("Older", saved.Subject);
 					Assert.Equal("Body of Older", saved.TextBody.Trim());
+					// Once the message is gone from the server, the error is shown and the list unlocked.
+					Fill();
+					activate();
+					Assert.StartsWith("No message with the UIDL", Ui.NextMessage());
+					Ui.WaitUntil(() => view.Enabled);
 				}
 			}
 			finally
