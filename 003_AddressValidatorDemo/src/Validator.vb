@@ -44,7 +44,7 @@ Class Validator
             ' Checking for "*domain_name.com" 
             If addr.Contains("*") Then
                 Dim domain As String = addr.Substring(addr.LastIndexOf("*"c) + 1)
-                If email.ToLower().EndsWith(domain) Then
+                If email.ToLower().EndsWith(domain.ToLower()) Then
                     Return True
                 End If
             ElseIf addr.ToLower() = email.ToLower() Then
