@@ -44,10 +44,12 @@ Partial Public Class fMain
 
             lStatus.Text = "Disconnecting from server"
             Await imap.DisconnectAsync()
+            imap.Dispose()
 
         Catch ex As MailBeeUserAbortException
             ' A user abort skips the error report and leaves imapFolders as Nothing.
             isOperationInProgress = False
+            imap.Dispose()
         Catch ex As MailBeeException
             ' The memory log must be read before Dispose.
             Dim dbgInfo As String = imap.Log.GetMemoryLog()

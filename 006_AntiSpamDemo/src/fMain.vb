@@ -350,6 +350,8 @@ Partial Public Class fMain
         If isTrainingNotSaved Then
             e.Cancel = MessageBox.Show(Me, "Discard the training results and exit without saving?" + ControlChars.NewLine + _
                 "Click 'No' to return and save the database.", "Warning", MessageBoxButtons.YesNo) = System.Windows.Forms.DialogResult.No
+            ' Staying leaves a running load, scoring or training going.
+            If e.Cancel Then Return
         End If
         ' pop and imp are set only while a load is running. Abort makes the pending call throw
         ' MailBeeUserAbortException, which the loader catches and which clears the flag.

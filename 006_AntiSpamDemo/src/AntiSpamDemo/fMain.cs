@@ -955,10 +955,12 @@ public class fMain : System.Windows.Forms.Form
                 fc = await localImp.DownloadFoldersAsync();
                 lStatus.Text = "Disconnecting from server";
                 await localImp.DisconnectAsync();
+                localImp.Dispose();
             }
             catch (MailBee.MailBeeUserAbortException)
             {
                 isOperationInProgress = false;
+                localImp.Dispose();
             }
             catch (MailBee.MailBeeException exc)
             {
@@ -1409,6 +1411,8 @@ public class fMain : System.Windows.Forms.Form
 		{
 			e.Cancel =  MessageBox.Show(this, "Discard the training results and exit without saving?\r\nClick 'No' to return and save the database." , "Warning",
 						System.Windows.Forms.MessageBoxButtons.YesNo) == DialogResult.No;
+			// Staying leaves a running load, scoring or training going.
+			if (e.Cancel) return;
 		}
 		// pop and imp are non-null only while a load is running. Abort makes the pending call
 		// throw MailBeeUserAbortException, which the loader catches and which clears the flag.
