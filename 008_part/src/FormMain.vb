@@ -98,7 +98,7 @@ Partial Public Class FormMain
 			' messages sent from your IP address. 
 			Dim server As New SmtpServer()
 			server.Name = textBoxSmtpServer.Text.Trim()
-			' The port text must be an integer. The Catch below handles only MailBeeException.
+			' The port text must be an integer; the Catch below shows the error of any other text.
 			server.Port = Convert.ToInt32(textBoxSmtpPort.Text)
 
 			If checkBoxTLSOverSmtp.Checked Then
@@ -136,6 +136,8 @@ Partial Public Class FormMain
 
 			MessageBox.Show("Send process has been completed.")
 		Catch ex As MailBeeException
+			MessageBox.Show(ex.Message, "Error")
+		Catch ex As FormatException
 			MessageBox.Show(ex.Message, "Error")
 		End Try
 	End Sub
