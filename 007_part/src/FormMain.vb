@@ -134,6 +134,7 @@ Public Class FormMain
             ' application instead of reporting an error.
             If aborted Then
                 Application.Exit()
+                Return
             ElseIf pop.IsConnected Then
                 Try
                     pop.Disconnect()
@@ -229,6 +230,7 @@ Public Class FormMain
         Catch ex As MailBee.MailBeeException
             If aborted Then
                 Application.Exit()
+                Return
             ElseIf pop.IsConnected Then
                 Try
                     pop.Disconnect()

@@ -1,4 +1,8 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
 Imports System.Reflection
+Imports System.Threading.Tasks
 Imports TestSupport
 Imports Xunit
 
@@ -27,6 +31,12 @@ Public Class Pop3DemoTests
         Return Ui.Find(Of ListView)(form, "listViewMsgs")
     End Function
 
+    ' Activates the first row, as a double-click does.
+    Private Shared Sub Activate(view As ListView)
+        view.Items(0).Selected = True
+        GetType(ListView).GetMethod("OnItemActivate", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(view, {EventArgs.Empty})
+    End Sub
+
     <Theory, InlineData(False), InlineData(True)>
     Public Sub ListsTheHeaders(newerFirst As Boolean)
         Ui.Run(
@@ -51,9 +61,7 @@ Public Class Pop3DemoTests
             Sub()
                 Fill(Message("Older"), Message("Newer", "notes.txt"))
                 Using form As FormMain = Open()
-                    Dim view As ListView = List(form, True)
-                    view.Items(0).Selected = True
-                    GetType(ListView).GetMethod("OnItemActivate", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(view, {EventArgs.Empty})
+                    Activate(List(form, True))
                     Dim viewer As Form = Nothing
                     Ui.WaitUntil(Function()
                                      viewer = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) TypeOf f Is FormViewMsg AndAlso f.Visible)
@@ -65,6 +73,72 @@ Public Class Pop3DemoTests
                     WaitForStatus(form, "Completed successfully")
                 End Using
             End Sub)
+    End Sub
+
+    ' The window is closed while the header list (TOP) or the message (RETR) is downloading.
+    <Theory, InlineData("TOP"), InlineData("RETR")>
+    Public Sub ClosingTheWindowDuringADownloadEndsTheProgram(command As String)
+        Fill(Message("Only"))
+        ' Passes POP3 on to the mail host and goes silent once the program sends the command.
+        Dim proxy As New TcpListener(IPAddress.Parse("127.0.0.4"), 110)
+        proxy.Server.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, True)
+        proxy.Start()
+        Dim reached As Boolean = False
+        Dim done As New Threading.ManualResetEvent(False)
+        Task.Run(Sub()
+                     While True
+                         Using client = proxy.AcceptTcpClient(), host As New TcpClient("127.0.0.1", 110), reader As New StreamReader(client.GetStream())
+                             host.GetStream().CopyToAsync(client.GetStream())
+                             Dim line = reader.ReadLine()
+                             While line IsNot Nothing AndAlso Not line.StartsWith(command)
+                                 Dim bytes = Text.Encoding.ASCII.GetBytes(line & vbCrLf)
+                                 host.GetStream().Write(bytes, 0, bytes.Length)
+                                 line = reader.ReadLine()
+                             End While
+                             reached = line IsNot Nothing
+                             If reached Then done.WaitOne()
+                         End Using
+                     End While
+                 End Sub)
+        Try
+            Ui.Run(Sub()
+                       Dim drive As New Timer With {.Interval = 50}
+                       AddHandler drive.Tick, Sub()
+                                                  Dim form = Application.OpenForms.OfType(Of FormMain)().FirstOrDefault()
+                                                  If form Is Nothing Then Return
+                                                  drive.Dispose()
+                                                  Ui.Find(Of TextBox)(form, "textBoxPop3Server").Text = "127.0.0.4"
+                                                  Ui.Find(Of TextBox)(form, "textBoxPop3User").Text = User
+                                                  Ui.Find(Of TextBox)(form, "textBoxPop3Password").Text = "secret"
+                                                  If command = "TOP" Then
+                                                      Ui.Find(Of Button)(form, "buttonGetMailList").PerformClick()
+                                                  Else
+                                                      Activate(List(form, False))
+                                                  End If
+                                                  Ui.WaitUntil(Function() reached, 30)
+                                                  ' The closing window stays a moment, as on a slow machine, so what the program does then shows.
+                                                  AddHandler form.FormClosed, Sub()
+                                                                                  Dim closeBy = DateTime.Now.AddSeconds(2)
+                                                                                  Ui.WaitUntil(Function() Ui.Messages.Any() OrElse DateTime.Now > closeBy)
+                                                                              End Sub
+                                                  form.Close()
+                                              End Sub
+                       drive.Start()
+                       ' From another thread, ends a run that the close left running, so the test fails instead of hanging.
+                       Dim hung As Boolean = False
+                       Using watchdog As New Threading.Timer(Sub()
+                                                                 hung = True
+                                                                 Application.Exit()
+                                                             End Sub, Nothing, 40000, Threading.Timeout.Infinite)
+                           FormMain.Main()
+                       End Using
+                       Assert.False(hung, "The program did not end.")
+                       Assert.Empty(Ui.Messages)
+                   End Sub)
+        Finally
+            done.Set()
+            proxy.Stop()
+        End Try
     End Sub
 
     <Fact>
