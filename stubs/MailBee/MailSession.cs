@@ -53,7 +53,12 @@ namespace MailBee
 			CancellationToken token = cts.Token;
 			try
 			{
-				return await call(token);
+				T result = await call(token);
+				// An abort that came after the call's last step, before its caller went on, still
+				// counts: the caller sees the call aborted.
+				if (token.IsCancellationRequested)
+					throw new MailBeeUserAbortException();
+				return result;
 			}
 			catch (Exception ex) when (!(ex is MailBeeException))
 			{

@@ -181,19 +181,24 @@ namespace MailBee.Pop3Mail
 		public async Task<MailMessage> DownloadEntireMessageAsync(bool autoConnect, string uidl)
 		{
 			bool connectHere = autoConnect && !IsConnected;
-			if (connectHere)
+			try
 			{
-				await ConnectAsync();
-				await AuthenticateAsync();
+				if (connectHere)
+				{
+					await ConnectAsync();
+					await AuthenticateAsync();
+				}
+				IList<string> uids = await session.Run(t => client.GetMessageUidsAsync(t));
+				int index = uids.IndexOf(uidl) + 1;
+				if (index == 0)
+					throw new MailBeeException("No message with the UIDL " + uidl + " is on the server.");
+				return await DownloadMessage(index);
 			}
-			IList<string> uids = await session.Run(t => client.GetMessageUidsAsync(t));
-			int index = uids.IndexOf(uidl) + 1;
-			if (index == 0)
-				throw new MailBeeException("No message with the UIDL " + uidl + " is on the server.");
-			MailMessage msg = await DownloadMessage(index);
-			if (connectHere)
-				await DisconnectAsync();
-			return msg;
+			finally
+			{
+				if (connectHere && IsConnected)
+					await DisconnectAsync();
+			}
 		}
 
 		/// <summary>Messages start to start + count - 1, whole; MessageDownloaded follows each one.</summary>
