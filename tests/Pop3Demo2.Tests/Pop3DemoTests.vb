@@ -102,37 +102,24 @@ Public Class Pop3DemoTests
                  End Sub)
         Try
             Ui.Run(Sub()
-                       Dim drive As New Timer With {.Interval = 50}
-                       AddHandler drive.Tick, Sub()
-                                                  Dim form = Application.OpenForms.OfType(Of FormMain)().FirstOrDefault()
-                                                  If form Is Nothing Then Return
-                                                  drive.Dispose()
-                                                  Ui.Find(Of TextBox)(form, "textBoxPop3Server").Text = "127.0.0.4"
-                                                  Ui.Find(Of TextBox)(form, "textBoxPop3User").Text = User
-                                                  Ui.Find(Of TextBox)(form, "textBoxPop3Password").Text = "secret"
-                                                  If command = "TOP" Then
-                                                      Ui.Find(Of Button)(form, "buttonGetMailList").PerformClick()
-                                                  Else
-                                                      Activate(List(form, False))
-                                                  End If
-                                                  Ui.WaitUntil(Function() reached, 30)
-                                                  ' The closing window stays a moment, as on a slow machine, so what the program does then shows.
-                                                  AddHandler form.FormClosed, Sub()
-                                                                                  Dim closeBy = DateTime.Now.AddSeconds(2)
-                                                                                  Ui.WaitUntil(Function() Ui.Messages.Any() OrElse DateTime.Now > closeBy)
-                                                                              End Sub
-                                                  form.Close()
-                                              End Sub
-                       drive.Start()
-                       ' From another thread, ends a run that the close left running, so the test fails instead of hanging.
-                       Dim hung As Boolean = False
-                       Using watchdog As New Threading.Timer(Sub()
-                                                                 hung = True
-                                                                 Application.Exit()
-                                                             End Sub, Nothing, 40000, Threading.Timeout.Infinite)
-                           FormMain.Main()
-                       End Using
-                       Assert.False(hung, "The program did not end.")
+                       Assert.True(Ui.RunMain(Of FormMain)(AddressOf FormMain.Main,
+                                                           Sub(form)
+                                                               Ui.Find(Of TextBox)(form, "textBoxPop3Server").Text = "127.0.0.4"
+                                                               Ui.Find(Of TextBox)(form, "textBoxPop3User").Text = User
+                                                               Ui.Find(Of TextBox)(form, "textBoxPop3Password").Text = "secret"
+                                                               If command = "TOP" Then
+                                                                   Ui.Find(Of Button)(form, "buttonGetMailList").PerformClick()
+                                                               Else
+                                                                   Activate(List(form, False))
+                                                               End If
+                                                               Ui.WaitUntil(Function() reached, 30)
+                                                               ' The closing window stays a moment, as on a slow machine, so what the program does then shows.
+                                                               AddHandler form.FormClosed, Sub()
+                                                                                               Dim closeBy = DateTime.Now.AddSeconds(2)
+                                                                                               Ui.WaitUntil(Function() Ui.Messages.Any() OrElse DateTime.Now > closeBy)
+                                                                                           End Sub
+                                                               form.Close()
+                                                           End Sub), "The program did not end.")
                        Assert.Empty(Ui.Messages)
                    End Sub)
         Finally

@@ -193,26 +193,13 @@ Public Class SmtpDemo2Tests
                  End Sub)
         ' The program runs from its Main, and its window is closed once the send is in DATA.
         Ui.Run(Sub()
-                   Dim drive As New Timer With {.Interval = 50}
-                   AddHandler drive.Tick, Sub()
-                                              Dim form = Application.OpenForms.OfType(Of FormMain)().FirstOrDefault()
-                                              If form Is Nothing Then Return
-                                              drive.Dispose()
-                                              Fill(form, "127.0.0.3", "user2@security.test")
-                                              Ui.Find(Of Button)(form, "buttonSendMail").PerformClick()
-                                              Ui.WaitUntil(Function() inData, 30)
-                                              form.Close()
-                                          End Sub
-                   drive.Start()
-                   ' From another thread, ends a run that the close left running, so the test fails instead of hanging.
-                   Dim hung As Boolean = False
-                   Using watchdog As New Threading.Timer(Sub()
-                                                             hung = True
-                                                             Application.Exit()
-                                                         End Sub, Nothing, 40000, Threading.Timeout.Infinite)
-                       FormMain.Main()
-                   End Using
-                   Assert.False(hung, "The program did not end.")
+                   Assert.True(Ui.RunMain(Of FormMain)(AddressOf FormMain.Main,
+                                                       Sub(form)
+                                                           Fill(form, "127.0.0.3", "user2@security.test")
+                                                           Ui.Find(Of Button)(form, "buttonSendMail").PerformClick()
+                                                           Ui.WaitUntil(Function() inData, 30)
+                                                           form.Close()
+                                                       End Sub), "The program did not end.")
                End Sub)
         silent.Stop()
     End Sub

@@ -120,6 +120,31 @@ namespace TestSupport
 			return Messages[count];
 		}
 
+		/// <summary>
+		/// Runs a program's Main; drive acts on its first window of type T once that is open. False
+		/// when Main has not returned after 40 s: the run is then ended from another thread, so the
+		/// test fails instead of hanging.
+		/// </summary>
+		public static bool RunMain<T>(Action main, Action<T> drive) where T : Form
+		{
+			var timer = new System.Windows.Forms.Timer { Interval = 50 };
+			timer.Tick += (s, e) =>
+			{
+				foreach (Form f in OpenForms())
+					if (f is T)
+					{
+						timer.Dispose();
+						drive((T)f);
+						return;
+					}
+			};
+			timer.Start();
+			bool hung = false;
+			using (new System.Threading.Timer(_ => { hung = true; Application.Exit(); }, null, 40000, Timeout.Infinite))
+				main();
+			return !hung;
+		}
+
 		/// <summary>A control or field of a form by its name, whatever its access.</summary>
 		public static T Find<T>(object owner, string name)
 		{
