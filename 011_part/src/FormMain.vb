@@ -10,7 +10,7 @@ Partial Public Class FormMain
 
         ' Applies process-wide to MailBee, 1048576 bytes (1 MiB), and is set before the mailer is
         ' initialized.
-        MailBee.[Global].TcpBufSize = 1048576
+        MailBee.Global.TcpBufSize = 1048576
 
         If Not InitializeMailBee() Then
             Return
