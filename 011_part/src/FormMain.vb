@@ -26,7 +26,7 @@ Partial Public Class FormMain
         Else
             ' Assumes authMethodArray follows the combo box item order and that an item is
             ' selected.
-            If Me.authMethodArray((Me.comboBoxAuthMethod.SelectedIndex)) = AuthenticationMethods.None Then
+            If Me.authMethodArray(Me.comboBoxAuthMethod.SelectedIndex) = AuthenticationMethods.None Then
                 MessageBox.Show("SMTP authentication is not used. In this mode," + vbCrLf + _
                 "most mail servers will allow sending to local recipients only.")
             End If
@@ -71,7 +71,7 @@ Partial Public Class FormMain
             ' A completed send can still have refused some recipients; report them instead of
             ' plain success.
             If mailer.GetRefusedRecipients().Count > 0 Then
-                MessageBox.Show(("The message was sent successfully to at least one recipient." + (vbCrLf + ("However, it could not have been delivered to the following recipients:" + (vbCrLf + mailer.GetRefusedRecipients.ToString())))))
+                MessageBox.Show("The message was sent successfully to at least one recipient." + vbCrLf + "However, it could not have been delivered to the following recipients:" + vbCrLf + mailer.GetRefusedRecipients.ToString())
             Else
                 MessageBox.Show("The message was sent successfully")
             End If
