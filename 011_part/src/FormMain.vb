@@ -151,7 +151,7 @@ Partial Public Class FormMain
             fileDialog.FileName, _
             MessageBodyType.Html, _
             System.Text.Encoding.Default, _
-            CType(12, ImportBodyOptions))
+            ImportBodyOptions.ImportEmbeddedFiles)
 
             ' Display embedded attachments if any.
             For Each att As MailBee.Mime.Attachment In mailer.Message.Attachments
