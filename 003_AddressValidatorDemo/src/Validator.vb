@@ -326,7 +326,7 @@ Class Validator
     End Function
 
     Public Async Function RunBulkVerifyAsync(ByVal useSqlReader As Boolean) As Task
-        Dim notVerificationAborted As Boolean = False
+        Dim isAborted As Boolean = False
         Dim isStandaloneReaderClosed As Boolean = False
         WriteReportLine("*** Verification started ***")
         Try
@@ -341,7 +341,7 @@ Class Validator
         Catch ue As MailBeeUserAbortException
             ' An abort ends the run normally and is reported as aborted. Any other exception
             ' leaves through the awaiting caller without FinishedOrAborted.
-            notVerificationAborted = True
+            isAborted = True
         Finally
             ' The reader is closed on every path, including unexpected exceptions.
             Dim dataReader As System.Data.IDataReader = _source.GetDataReader()
@@ -351,7 +351,7 @@ Class Validator
             End If
         End Try
 
-        If notVerificationAborted Then
+        If isAborted Then
             WriteReportLine("*** Verification aborted ***")
         Else
             WriteReportLine("*** Verification finished ***")
@@ -362,7 +362,7 @@ Class Validator
             _source.SaveDataFromTable()
         End If
 
-        FinishedOrAborted(notVerificationAborted, Nothing)
+        FinishedOrAborted(isAborted, Nothing)
     End Function
 
     ''' <summary>
