@@ -69,8 +69,7 @@ Partial Public Class Form1
 				' The highlight is cleared only if this index was marked in progress, so a
 				' completion with no earlier start only counts toward progress.
 				Dim i As Integer = Me._indicesInProgress.IndexOf(index)
-				If i < 0 Then
-				Else
+				If i >= 0 Then
 					lvData.Items(index).BackColor = Color.Empty
 					Me._indicesInProgress.RemoveAt(i)
 				End If
