@@ -65,13 +65,13 @@ Partial Public Class Form1
 			End If
 
 			If isCompleted Then
-				Me._finishedRowsCount += 1
+				_finishedRowsCount += 1
 				' The highlight is cleared only if this index was marked in progress, so a
 				' completion with no earlier start only counts toward progress.
-				Dim i As Integer = Me._indicesInProgress.IndexOf(index)
+				Dim i As Integer = _indicesInProgress.IndexOf(index)
 				If i >= 0 Then
 					lvData.Items(index).BackColor = Color.Empty
-					Me._indicesInProgress.RemoveAt(i)
+					_indicesInProgress.RemoveAt(i)
 				End If
 				UpdateProgressBar()
 			Else
