@@ -388,7 +388,7 @@ Partial Public Class Form1
 		_isFormLoaded = True
 	End Sub
 
-	Private Async Sub btnVerify_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnValidate.Click
+	Private Async Sub btnValidate_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnValidate.Click
 
 		Dim doVerify As Boolean = True
 
