@@ -24,7 +24,7 @@ Partial Class Form1
     Private Sub InitializeComponent()
 		Me.components = New System.ComponentModel.Container()
 		Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Form1))
-		Me.cbFrozenTill = New System.Windows.Forms.ColumnHeader()
+		Me.chFrozenTill = New System.Windows.Forms.ColumnHeader()
 		Me.label7 = New System.Windows.Forms.Label()
 		Me.tpLog = New System.Windows.Forms.TabPage()
 		Me.txtLog = New System.Windows.Forms.TextBox()
@@ -67,10 +67,10 @@ Partial Class Form1
 		Me.tpData.SuspendLayout()
 		Me.SuspendLayout()
 		'
-		'cbFrozenTill
+		'chFrozenTill
 		'
-		Me.cbFrozenTill.Text = "Frozen till"
-		Me.cbFrozenTill.Width = 100
+		Me.chFrozenTill.Text = "Frozen till"
+		Me.chFrozenTill.Width = 100
 		'
 		'label7
 		'
@@ -264,7 +264,7 @@ Partial Class Form1
 		'
 		'lvData
 		'
-		Me.lvData.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.chEmail, Me.chStatus, Me.chLastUpdatedAt, Me.cbFrozenTill})
+		Me.lvData.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.chEmail, Me.chStatus, Me.chLastUpdatedAt, Me.chFrozenTill})
 		Me.lvData.Location = New System.Drawing.Point(6, 6)
 		Me.lvData.Name = "lvData"
 		Me.lvData.Size = New System.Drawing.Size(825, 288)
@@ -433,7 +433,7 @@ Partial Class Form1
 		Me.PerformLayout()
 
     End Sub
-	Private WithEvents cbFrozenTill As System.Windows.Forms.ColumnHeader
+	Private WithEvents chFrozenTill As System.Windows.Forms.ColumnHeader
 	Private WithEvents label7 As System.Windows.Forms.Label
 	Private WithEvents tpLog As System.Windows.Forms.TabPage
 	Private WithEvents txtLog As System.Windows.Forms.TextBox
