@@ -307,8 +307,7 @@ Friend Class DataSource
 		connString.InitialCatalog = databaseName
 		connString.IntegratedSecurity = True
 		connString.MultipleActiveResultSets = True ' needed for simultaneous selecting and updating
-		Dim sqlConn As New SqlConnection(connString.ConnectionString)
-		Return sqlConn
+		Return New SqlConnection(connString.ConnectionString)
 	End Function
 
 	Private Sub BulkInsertFromDataTableToSqlTable(sourceTable As DataTable, destSqlTableName As String)

@@ -173,8 +173,7 @@ Class Validator
 
             ' First of all, extract e-mail status from the e object
             ' and decide whether it's changed, or not.
-            Dim newStatus As AddressStatus = ReasonAnalyzer.GetNewStatus(addrInfo.LastStatus, e.Result, e.Reason)
-            addrInfo.LastStatus = newStatus
+            addrInfo.LastStatus = ReasonAnalyzer.GetNewStatus(addrInfo.LastStatus, e.Result, e.Reason)
             ' The timestamp is renewed even when the status is unchanged, which restarts any retry
             ' interval.
             addrInfo.LastUpdatedAt = timeCheck
