@@ -173,8 +173,7 @@ Class Validator
 
             ' First of all, extract e-mail status from the e object
             ' and decide whether it's changed, or not.
-            Dim newStatus As AddressStatus = ReasonAnalyzer.GetNewStatus(addrInfo.LastStatus, e.Result, e.Reason)
-            addrInfo.LastStatus = newStatus
+            addrInfo.LastStatus = ReasonAnalyzer.GetNewStatus(addrInfo.LastStatus, e.Result, e.Reason)
             ' The timestamp is renewed even when the status is unchanged, which restarts any retry
             ' interval.
             addrInfo.LastUpdatedAt = timeCheck
@@ -326,7 +325,7 @@ Class Validator
     End Function
 
     Public Async Function RunBulkVerifyAsync(ByVal useSqlReader As Boolean) As Task
-        Dim notVerificationAborted As Boolean = False
+        Dim isAborted As Boolean = False
         Dim isStandaloneReaderClosed As Boolean = False
         WriteReportLine("*** Verification started ***")
         Try
@@ -341,7 +340,7 @@ Class Validator
         Catch ue As MailBeeUserAbortException
             ' An abort ends the run normally and is reported as aborted. Any other exception
             ' leaves through the awaiting caller without FinishedOrAborted.
-            notVerificationAborted = True
+            isAborted = True
         Finally
             ' The reader is closed on every path, including unexpected exceptions.
             Dim dataReader As System.Data.IDataReader = _source.GetDataReader()
@@ -351,7 +350,7 @@ Class Validator
             End If
         End Try
 
-        If notVerificationAborted Then
+        If isAborted Then
             WriteReportLine("*** Verification aborted ***")
         Else
             WriteReportLine("*** Verification finished ***")
@@ -362,7 +361,7 @@ Class Validator
             _source.SaveDataFromTable()
         End If
 
-        FinishedOrAborted(notVerificationAborted, Nothing)
+        FinishedOrAborted(isAborted, Nothing)
     End Function
 
     ''' <summary>
