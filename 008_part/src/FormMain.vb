@@ -317,10 +317,10 @@ Partial Public Class FormMain
                 Await imp.SelectFolderAsync("Inbox")
 
                 ' The newest message in Inbox has the highest index, so MessageCount is used as
-                ' the index. It is widened to Long for the download call.
+                ' the index.
                 If (imp.MessageCount > 0) Then
                     ' download the top message
-                    Dim message As MailMessage = Await imp.DownloadEntireMessageAsync(CLng(imp.MessageCount), False)
+                    Dim message As MailMessage = Await imp.DownloadEntireMessageAsync(imp.MessageCount, False)
 
                     ' process and display it
                     message.Parser.HtmlToPlainMode = HtmlToPlainAutoConvert.Never
