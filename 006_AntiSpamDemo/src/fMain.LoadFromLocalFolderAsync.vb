@@ -36,9 +36,7 @@ Partial Public Class fMain
 
         ' Takes the last files in the GetFiles list, e.g. 100 files and a count of 30 gives
         ' indices 70 to 99.
-        Dim fromFileIndex As Integer = msgFiles.Length - msgsToLoadCount
-        Dim toFileIndex As Integer = msgFiles.Length - 1
-        For fileIndex As Integer = fromFileIndex To toFileIndex
+        For fileIndex As Integer = msgFiles.Length - msgsToLoadCount To msgFiles.Length - 1
             Dim msg As New MailMessage()
             Await msg.LoadMessageAsync(msgFiles(fileIndex))
 
