@@ -330,8 +330,7 @@ public class FormMain : System.Windows.Forms.Form
 
     private async void buttonGetMailList_Click(object sender, System.EventArgs e)
     {
-        bool Initialized = InitializeMailBee();
-        if (! Initialized) return;
+        if (!InitializeMailBee()) return;
 
         this.buttonGetMailList.Enabled = false;
         this.checkBoxNewerFirst.Enabled = false;
