@@ -170,7 +170,7 @@ Partial Public Class FormMain
                             Console.Out.NewLine & "By default, ""MY"" (Personal) system store of the " & _
                             "certificates will be used.")
                     End If
-                    Dim result As DecryptionResult = smime.Decrypt(msg, decryptionStore)
+                    Dim result As SmimeResult = smime.Decrypt(msg, decryptionStore)
                     msg = result.DecryptedMessage
                     ' Decrypt returns a different message object, so the parser setting has to be
                     ' applied again.
@@ -180,7 +180,7 @@ Partial Public Class FormMain
 
                 If msg.IsSigned Then
 
-                    Dim vr As VerificationResult = smime.Verify(msg, MessageVerificationFlags.All, Nothing)
+                    Dim vr As SmimeResult = smime.Verify(msg, MessageVerificationFlags.All, Nothing)
 
                     ' This copy is consumed bit by bit below.
                     Dim tempVerificationResult As MessageVerificationFlags = vr.VerificationResult

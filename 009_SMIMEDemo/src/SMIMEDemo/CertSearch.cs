@@ -391,10 +391,10 @@ namespace SMIMEDemo
 
 			try 
 			{
-				MailBee.Security.CertStoreType storeLocation = MailBee.Security.CertStoreType.CertStoreUser;
+				MailBee.Security.CertStoreType storeLocation = MailBee.Security.CertStoreType.System;
 				MailBee.Security.CertificateStore fromStore = new MailBee.Security.CertificateStore(storeName, storeLocation, null);
 				// An empty search string matches every certificate in the store.
-				this._searchResults = fromStore.FindCertificates(this.textBoxSearch.Text, MailBee.Security.CertificateFields.CertificatesAll);
+				this._searchResults = fromStore.FindCertificates(this.textBoxSearch.Text, MailBee.Security.CertificateFields.All);
 				this.UpdateOutputResults();
 			} 
 			catch (MailBee.MailBeeException ex) 
@@ -509,18 +509,18 @@ namespace SMIMEDemo
 				{
 					string password = null;
 					// Files with an extension outside the switch fall back to DER X.509.
-					MailBee.Security.CertFileType certType = MailBee.Security.CertFileType.CertFileTypeX509Der; 
+					MailBee.Security.CertFileType certType = MailBee.Security.CertFileType.Cer; 
 					// Detect certificate file type and initialize accordingly.
 					switch (Path.GetExtension(this.openCertFileDialog.FileName).ToLower()) 
 					{
 						case ".cer": 
-							certType = MailBee.Security.CertFileType.CertFileTypeX509Der;
+							certType = MailBee.Security.CertFileType.Cer;
 							break;
 						case ".p7b": 
-							certType = MailBee.Security.CertFileType.CertFileTypeSignedPKCS7;
+							certType = MailBee.Security.CertFileType.P7B;
 							break;
 						case ".pfx":
-							certType = MailBee.Security.CertFileType.CertFileTypePKCS12;
+							certType = MailBee.Security.CertFileType.PFX;
 							// Cancelling the password prompt returns before the certificate is
 							// loaded; the file box was already cleared so no stale path stays
 							// shown.

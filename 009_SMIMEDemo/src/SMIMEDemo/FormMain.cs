@@ -856,7 +856,7 @@ namespace SMIMEDemo
 				{
 					Smime smime = new Smime();
 
-					msg.Parser.HtmlToPlainMode = HtmlToPlainAutoConvert.Disabled;
+					msg.Parser.HtmlToPlainMode = HtmlToPlainAutoConvert.Never;
 
 					labelEncrypted.Text = msg.IsEncrypted ? "Yes" : "No";
 					if (msg.IsEncrypted == true)
@@ -878,7 +878,7 @@ namespace SMIMEDemo
 						msg = res.DecryptedMessage;
 						// The setting is applied again because the decrypted message is a separate
 						// object that does not inherit it from the encrypted one.
-						msg.Parser.HtmlToPlainMode = HtmlToPlainAutoConvert.Disabled;
+						msg.Parser.HtmlToPlainMode = HtmlToPlainAutoConvert.Never;
 					}
 
 					// Checked after decryption because the signed content is only visible once the
@@ -886,7 +886,7 @@ namespace SMIMEDemo
 					if (msg.IsSigned == true)
 					{
 						// Check signature
-						SmimeResult res = smime.Verify(msg, MessageVerificationFlags.CheckAll, null);
+						SmimeResult res = smime.Verify(msg, MessageVerificationFlags.All, null);
 						MessageVerificationFlags verificationResult = res.VerificationResult;
 
 						// None means no verification problem was raised under CheckAll, so only

@@ -270,7 +270,7 @@ namespace SMIMEDemo
 		{
 			try 
 			{
-				CertStoreType storeType = CertStoreType.CurrentUserStore;
+				CertStoreType storeType = CertStoreType.System;
 				string storeLocation = string.Empty;
 
 				// In file mode the path comes from textBoxCertFile, which is emptied whenever
@@ -278,7 +278,7 @@ namespace SMIMEDemo
 				if (radioButtonSelectFromFile.Checked)
 				{
 					storeLocation = textBoxCertFile.Text;
-					storeType = CertStoreType.File;
+					storeType = CertStoreType.PFXFile;
 				}
 				else
 				{
@@ -371,7 +371,7 @@ namespace SMIMEDemo
 				listViewSearchResult.Items.Clear();
 				try 
 				{
-					CertFileType type = CertFileType.PfxFile;
+					CertFileType type = CertFileType.PFX;
 					using (InputStr pfxPassword = new InputStr())
 					{
 						textBoxCertFile.Text = string.Empty;
@@ -436,7 +436,7 @@ namespace SMIMEDemo
 			try 
 			{
 				//	Define the store that contains the decryption certificate.
-				CertStoreType storeType = CertStoreType.CurrentUserStore;
+				CertStoreType storeType = CertStoreType.System;
 				// System stores are opened without a password.
 				CertificateStore store = new CertificateStore(storeLocation, storeType, null);
 				// This replaces the collection rather than adding to it, so only the current
