@@ -8,7 +8,7 @@ using System.Text.RegularExpressions;
 
 namespace MailBee.Mime
 {
-	public enum HtmlToPlainAutoConvert { Never = 0, Disabled = Never, IfHtml = 1 }
+	public enum HtmlToPlainAutoConvert { Never = 0, IfHtml = 1 }
 
 	public class MessageParser
 	{

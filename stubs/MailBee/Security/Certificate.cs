@@ -15,17 +15,17 @@ namespace MailBee.Security
 {
 	public enum CertFileType
 	{
-		Cer = 0, CertFileTypeX509Der = Cer,
-		P7B = 1, CertFileTypeSignedPKCS7 = P7B,
-		PFX = 2, CertFileTypePKCS12 = PFX, PfxFile = PFX
+		Cer = 0,
+		P7B = 1,
+		PFX = 2
 	}
 
 	public enum CertStoreType
 	{
 		/// <summary>A store of the current user (Mono keeps them under ~/.config/.mono/certs).</summary>
-		System = 0, CertStoreUser = System, CurrentUserStore = System,
+		System = 0,
 		/// <summary>A .pfx file opened with its password.</summary>
-		PFXFile = 1, File = PFXFile
+		PFXFile = 1
 	}
 
 	[Flags]
@@ -33,7 +33,7 @@ namespace MailBee.Security
 	{
 		EmailAddress = 1,
 		/// <summary>Issued to, subject, issuer, serial number and e-mail address.</summary>
-		All = 0xFFFF, CertificatesAll = All
+		All = 0xFFFF
 	}
 
 	/// <summary>A certificate, also held as BouncyCastle's, with its private key where it has one.</summary>

@@ -23,8 +23,7 @@ namespace MailBee.Security
 		CertificateNotTrusted = 4,
 		/// <summary>The signer's certificate is not issued to the From address.</summary>
 		EmailAddressMismatch = 8,
-		All = MessageTampered | CertificateExpired | CertificateNotTrusted | EmailAddressMismatch,
-		CheckAll = All
+		All = MessageTampered | CertificateExpired | CertificateNotTrusted | EmailAddressMismatch
 	}
 
 	public class SmimeResult
@@ -32,10 +31,6 @@ namespace MailBee.Security
 		public MailMessage DecryptedMessage { get; internal set; }
 		public MessageVerificationFlags VerificationResult { get; internal set; }
 	}
-
-	public class DecryptionResult : SmimeResult { }
-
-	public class VerificationResult : SmimeResult { }
 
 	public class MailBeeSmimeWin32Exception : MailBeeException
 	{
@@ -65,17 +60,17 @@ namespace MailBee.Security
 			return MailMessage.FromMimeMessage(SmimeCore.Encrypt(message.Source ?? message.ToMimeMessage(), certificates));
 		}
 
-		public DecryptionResult Decrypt(MailMessage message, params CertificateStore[] stores)
+		public SmimeResult Decrypt(MailMessage message, params CertificateStore[] stores)
 		{
 			var keys = stores.Where(s => s != null).SelectMany(s => s.Certificates);
-			return new DecryptionResult { DecryptedMessage = MailMessage.FromMimeMessage(SmimeCore.Decrypt(message.Source ?? message.ToMimeMessage(), keys)) };
+			return new SmimeResult { DecryptedMessage = MailMessage.FromMimeMessage(SmimeCore.Decrypt(message.Source ?? message.ToMimeMessage(), keys)) };
 		}
 
-		public VerificationResult Verify(MailMessage message, MessageVerificationFlags flags, CertificateStore extraCertificates)
+		public SmimeResult Verify(MailMessage message, MessageVerificationFlags flags, CertificateStore extraCertificates)
 		{
 			var extra = extraCertificates == null ? Enumerable.Empty<Certificate>() : extraCertificates.Certificates;
 			MimeMessage content;
-			var result = new VerificationResult { VerificationResult = SmimeCore.Verify(message.Source ?? message.ToMimeMessage(), extra, out content) & flags };
+			var result = new SmimeResult { VerificationResult = SmimeCore.Verify(message.Source ?? message.ToMimeMessage(), extra, out content) & flags };
 			if (content != null)
 				message.ReadFrom(content);
 			return result;
