@@ -191,7 +191,7 @@ Partial Public Class CertSearch
         For Each cert As Certificate In Me._searchResults
 
             ' The column order here must match the headers.
-            Dim listString As String() = {cert.IssuedTo, cert.IssuedBy, cert.EmailAddress, CStr(IIf(cert.HasPrivateKey, "Yes", "No"))}
+            Dim listString As String() = {cert.IssuedTo, cert.IssuedBy, cert.EmailAddress, IIf(cert.HasPrivateKey, "Yes", "No")}
 
             Dim item As New ListViewItem(listString)
             item.Tag = cert

@@ -38,8 +38,7 @@ Partial Public Class FormMain
                 smtp.Message = smime.Encrypt(smtp.Message, encryptionCerts)
             End If
 
-            ' IIf returns Object, so the result must be cast back to the enum.
-            Dim mode As AuthenticationMethods = CType(IIf(checkBoxUseSMTPAuth.Checked, AuthenticationMethods.Auto, AuthenticationMethods.None), AuthenticationMethods)
+            Dim mode As AuthenticationMethods = IIf(checkBoxUseSMTPAuth.Checked, AuthenticationMethods.Auto, AuthenticationMethods.None)
             Dim server As SmtpServer = smtp.SmtpServers.Add(textBoxSMTPServer.Text, textBoxSMTPUserName.Text, textBoxSMTPPassword.Text, mode)
             server.AuthOptions = AuthenticationOptions.PreferSimpleMethods ' our demo server requirement
 

@@ -95,7 +95,7 @@ Public Class SelectStore
 			subitems(0) = cert.IssuedTo
 			subitems(1) = cert.IssuedBy
 			subitems(2) = cert.EmailAddress
-			subitems(3) = CStr(IIf(cert.HasPrivateKey, "Yes", "No"))
+			subitems(3) = IIf(cert.HasPrivateKey, "Yes", "No")
 
 			Dim svItem As New ListViewItem(subitems)
 

@@ -800,7 +800,7 @@ namespace SMIMEDemo
 				await imapCom.SelectFolderAsync("Inbox");
 
 				if (imapCom.MessageCount > 0)
-					msg = await imapCom.DownloadEntireMessageAsync((long)imapCom.MessageCount, false);
+					msg = await imapCom.DownloadEntireMessageAsync(imapCom.MessageCount, false);
 
 				await imapCom.DisconnectAsync();
 
