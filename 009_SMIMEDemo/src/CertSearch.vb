@@ -197,7 +197,7 @@ Partial Public Class CertSearch
             item.Tag = cert
 
             ' Add an item to the listview control if HideCertWithoutPrivateKey checkbox is not checked or listView item is certificate with private key
-            If Not (Me.checkBoxHideCertWithoutPrivateKey.Checked = True) Or cert.HasPrivateKey Then
+            If Not Me.checkBoxHideCertWithoutPrivateKey.Checked Or cert.HasPrivateKey Then
                 Me.listViewSearchResult.Items.Add(item)
             End If
         Next
@@ -272,7 +272,7 @@ Partial Public Class CertSearch
 
     Private Sub comboBoxStoreName_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles comboBoxStoreName.SelectedIndexChanged
         ' update search results base for further store search ( depending on store type )
-        If Me.radioButtonFindInStore.Checked = True Then
+        If Me.radioButtonFindInStore.Checked Then
             Me.SearchInSystemStore()
         End If
     End Sub
