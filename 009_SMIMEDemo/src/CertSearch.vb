@@ -74,7 +74,7 @@ Partial Public Class CertSearch
 #Region "Form Events"
 
 
-    Private Sub InputCert_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub CertSearch_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         ' check the "Find certificate..." radio button
         Me.radioButtonFindInStore.Checked = True
         ' At load neither radio button was checked yet, so checking this one does not change

@@ -350,7 +350,7 @@ namespace SMIMEDemo
 			this.ShowInTaskbar = false;
 			this.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent;
 			this.Text = " Select Certificate";
-			this.Load += new System.EventHandler(this.InputCert_Load);
+			this.Load += new System.EventHandler(this.CertSearch_Load);
 			this.groupBoxStoreLocation.ResumeLayout(false);
 			this.groupBoxCertsFound.ResumeLayout(false);
 			this.ResumeLayout(false);
@@ -358,7 +358,7 @@ namespace SMIMEDemo
 		}
 		#endregion
 
-		private void InputCert_Load(object sender, System.EventArgs e)
+		private void CertSearch_Load(object sender, System.EventArgs e)
 		{
 			// Set default mode.
 			this.radioButtonFindInStore.Checked = true;
