@@ -80,7 +80,7 @@ Partial Public Class CertSearch
         ' At load neither radio button was checked yet, so checking this one does not change
         ' radioButtonSelectFromFile and its handler would not fire. This call sets the enabled
         ' controls and runs the first store search.
-        Me.radioButtonFindInStore_CheckedChanged(sender, e)
+        Me.radioButtonSelectFromFile_CheckedChanged(sender, e)
     End Sub
 
 
@@ -154,11 +154,11 @@ Partial Public Class CertSearch
     End Sub
 
     ''' <summary>
-    ''' Despite its name, this handles radioButtonSelectFromFile. Both radio buttons share one group
+    ''' This radio button and radioButtonFindInStore share one group
     ''' box, so switching either flips that button and this runs on every switch. It then
     ''' re-searches the store when store mode is on.
     ''' </summary>
-    Private Sub radioButtonFindInStore_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles radioButtonSelectFromFile.CheckedChanged
+    Private Sub radioButtonSelectFromFile_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles radioButtonSelectFromFile.CheckedChanged
         ' event fired when radioButtonSelectFromFile checked/unchecked
         Me.EnableFormControls(Me.radioButtonSelectFromFile.Checked)
         Me.comboBoxStoreName_SelectedIndexChanged(sender, e)

@@ -272,7 +272,7 @@ namespace SMIMEDemo
 			this.radioButtonSelectFromFile.Size = new System.Drawing.Size(288, 24);
 			this.radioButtonSelectFromFile.TabIndex = 0;
 			this.radioButtonSelectFromFile.Text = "Select certificates from file";
-			this.radioButtonSelectFromFile.CheckedChanged += new System.EventHandler(this.radioButtonFindInStore_CheckedChanged);
+			this.radioButtonSelectFromFile.CheckedChanged += new System.EventHandler(this.radioButtonSelectFromFile_CheckedChanged);
 			// 
 			// groupBoxCertsFound
 			// 
@@ -364,7 +364,7 @@ namespace SMIMEDemo
 			this.radioButtonFindInStore.Checked = true;
 			// Setting Checked does not raise the handler when the value is already true, so it is
 			// called directly to apply the enabled states and run the first store search.
-			this.radioButtonFindInStore_CheckedChanged(sender, e);
+			this.radioButtonSelectFromFile_CheckedChanged(sender, e);
 		}
 
 		private void buttonSearch_Click(object sender, System.EventArgs e)
@@ -437,7 +437,7 @@ namespace SMIMEDemo
 		/// Wired to radioButtonSelectFromFile, whose CheckedChanged fires whenever either radio
 		/// button of the pair is toggled.
 		/// </summary>
-		private void radioButtonFindInStore_CheckedChanged(object sender, System.EventArgs e)
+		private void radioButtonSelectFromFile_CheckedChanged(object sender, System.EventArgs e)
 		{
 			this.EnableFormControls(this.radioButtonSelectFromFile.Checked);
 			this.comboBoxStoreName_SelectedIndexChanged(sender, e);
