@@ -12,7 +12,7 @@ Partial Public Class FormMain
     ''' Builds a plain-text message, optionally signs and then encrypts it, and sends it. Only
     ''' MailBee errors are caught; any other exception propagates to the caller.
     ''' </summary>
-    Private Async Function buttonSendEmail_ClickAsync() As Task
+    Private Async Function buttonSend_ClickAsync() As Task
         If Not InitMailBeeLicense() Then
             Return
         End If
@@ -125,7 +125,7 @@ Partial Public Class FormMain
     ''' Fields are cleared before the license check, so a failed check or an empty mailbox leaves no
     ''' data from a previous message.
     ''' </summary>
-    Private Async Function buttonReceiveEmail_ClickAsync() As Task
+    Private Async Function buttonGetLastEmail_ClickAsync() As Task
         textBoxIncomingMailFrom.Text = String.Empty
         textBoxIncomingMailTo.Text = String.Empty
         textBoxIncomingMailSubject.Text = String.Empty
@@ -269,11 +269,11 @@ Partial Public Class FormMain
     End Function
 
     Private Async Sub buttonSend_Click(ByVal sender As Object, ByVal e As EventArgs) Handles buttonSend.Click
-        Await buttonSendEmail_ClickAsync()
+        Await buttonSend_ClickAsync()
     End Sub
 
     Private Async Sub buttonGetLastEmail_Click(ByVal sender As Object, ByVal e As EventArgs) Handles buttonGetLastEmail.Click
-        Await buttonReceiveEmail_ClickAsync()
+        Await buttonGetLastEmail_ClickAsync()
     End Sub
 
     ''' <summary>
