@@ -114,8 +114,8 @@ Partial Public Class CertSearch
         Try
             ' Only MailBeeException is caught. Other exceptions propagate to the caller of the
             ' handler.
-            Dim s As CertificateStore = New CertificateStore(storeName, CertStoreType.System, Nothing)
-            Me._searchResults = s.FindCertificates(Me.textBoxSearch.Text, CertificateFields.All)
+            Dim store As CertificateStore = New CertificateStore(storeName, CertStoreType.System, Nothing)
+            Me._searchResults = store.FindCertificates(Me.textBoxSearch.Text, CertificateFields.All)
 
             ' update output results control
             Me.UpdateOutputResults()

@@ -157,8 +157,8 @@ Public Class SelectStore
 
 		Try
 			Dim searchType As CertStoreType = CertStoreType.System
-			Dim storeName As New CertificateStore(searchFrom, searchType, Nothing)
-			_certs = storeName.GetAllCertificates()
+			Dim store As New CertificateStore(searchFrom, searchType, Nothing)
+			_certs = store.GetAllCertificates()
 			UpdateOutputResults()
 		Catch err As MailBeeException
 			MessageBox.Show(err.Message, "Error")
