@@ -219,8 +219,8 @@ Partial Public Class CertSearch
             Me.listViewSearchResult.Items.Clear()
 
             Try
-                ' key containter name to generate private key for Personal Information Exchange (*.pfx)
-                Dim certKeyContainerName As String = Nothing
+                ' password of the private key in a Personal Information Exchange (*.pfx) file
+                Dim pfxPassword As String = Nothing
                 ' Any extension other than .pfx or .p7b is loaded as Cer.
                 Dim fileType As CertFileType = CertFileType.Cer
                 ' Select the Certificate File Type ( Cer, p7b, pfx ) by the extension of the selected file
@@ -232,14 +232,14 @@ Partial Public Class CertSearch
                     Case ".pfx"
                         fileType = CertFileType.PFX
 
-                        ' A .pfx needs a key container name before loading. Cancelling leaves both
+                        ' A .pfx needs its password before loading. Cancelling leaves both
                         ' the list and the path box empty.
-                        Using certKeyContainerNameInput As New InputStr()
-                            ' invalidate previously selected certificate, key container name is required
+                        Using pfxPasswordInput As New InputStr()
+                            ' invalidate previously selected certificate, password is required
                             Me.textBoxCertFile.Text = String.Empty
-                            If certKeyContainerNameInput.ShowDialog() = DialogResult.OK Then
+                            If pfxPasswordInput.ShowDialog() = DialogResult.OK Then
                                 ' get value from the modal dialog
-                                certKeyContainerName = certKeyContainerNameInput.InputValue
+                                pfxPassword = pfxPasswordInput.InputValue
                             Else
                                 ' cancel button clicked, operation cancelled
                                 Exit Sub
@@ -247,8 +247,8 @@ Partial Public Class CertSearch
                         End Using
                 End Select
 
-                ' certKeyContainerName stays Nothing for .cer and .p7b files.
-                Dim cert As New Certificate(Me.openCertFileDialog.FileName, fileType, certKeyContainerName)
+                ' pfxPassword stays Nothing for .cer and .p7b files.
+                Dim cert As New Certificate(Me.openCertFileDialog.FileName, fileType, pfxPassword)
                 Me._searchResults.Add(cert)
 
                 Me.textBoxCertFile.Text = Me.openCertFileDialog.FileName
