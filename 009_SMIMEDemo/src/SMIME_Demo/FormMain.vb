@@ -229,14 +229,14 @@ Public Class FormMain
 						labelEncrypted.Text = "Yes"
 						' If this dialog is cancelled, the private certificate settings kept from
 						' earlier (signing or a previous decrypt) are used unchanged.
-						Dim frmInputCert As Object = New InputCert(True)
+						Dim frmInputCert As New InputCert(True)
 						If frmInputCert.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-							Me.privateCertStoreName = CStr(frmInputCert.StoreName)
-							Me.privateCertStoreType = CInt(frmInputCert.StoreType)
-							Me.privateCertIssuedTo = CStr(frmInputCert.IssuedTo)
-							Me.privateCertIssuedBy = CStr(frmInputCert.IssuedBy)
-							Me.privateCertFriendlyName = CStr(frmInputCert.FriendlyName)
-							Me.privateCertPassword = CStr(frmInputCert.Password)
+							Me.privateCertStoreName = frmInputCert.StoreName
+							Me.privateCertStoreType = frmInputCert.StoreType
+							Me.privateCertIssuedTo = frmInputCert.IssuedTo
+							Me.privateCertIssuedBy = frmInputCert.IssuedBy
+							Me.privateCertFriendlyName = frmInputCert.FriendlyName
+							Me.privateCertPassword = frmInputCert.Password
 						End If
 
 						oSMIME.SelectSenderCert(privateCertStoreName, privateCertStoreType, privateCertIssuedTo, privateCertIssuedBy, privateCertFriendlyName, privateCertPassword)
