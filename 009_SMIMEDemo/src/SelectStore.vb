@@ -30,10 +30,9 @@ Public Class SelectStore
 
 	Private Sub buttonOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonOk.Click
 		Try
-			Dim searchFrom As String
+			Dim searchFrom As String = String.Empty
 			Dim searchType As CertStoreType = CertStoreType.System
 
-			searchFrom = String.Empty
 			If radioButtonSelectFromFile.Checked Then
 				searchFrom = textBoxCertFile.Text
 				searchType = CertStoreType.PFXFile
@@ -108,10 +107,8 @@ Public Class SelectStore
 			_certs.Clear()
 			listViewSearchResult.Items.Clear()
 			Try
-				Dim inputDlg As InputStr
 				Dim certFileType As CertFileType = CertFileType.Pfx
-				inputDlg = New InputStr()
-				Using inputDlg
+				Using inputDlg As New InputStr()
 					' The path is shown only after a successful load, so OK never opens a file that
 					' failed or was cancelled.
 					textBoxCertFile.Text = String.Empty
