@@ -96,9 +96,9 @@ Public Class SelectStore
 			subitems(2) = cert.EmailAddress
 			subitems(3) = IIf(cert.HasPrivateKey, "Yes", "No")
 
-			Dim svItem As New ListViewItem(subitems)
+			Dim listItem As New ListViewItem(subitems)
 
-			listViewSearchResult.Items.Add(svItem)
+			listViewSearchResult.Items.Add(listItem)
 		Next
 	End Sub
 
