@@ -74,13 +74,13 @@ Partial Public Class CertSearch
 #Region "Form Events"
 
 
-    Private Sub InputCert_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub CertSearch_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         ' check the "Find certificate..." radio button
         Me.radioButtonFindInStore.Checked = True
         ' At load neither radio button was checked yet, so checking this one does not change
         ' radioButtonSelectFromFile and its handler would not fire. This call sets the enabled
         ' controls and runs the first store search.
-        Me.radioButtonFindInStore_CheckedChanged(sender, e)
+        Me.radioButtonSelectFromFile_CheckedChanged(sender, e)
     End Sub
 
 
@@ -114,8 +114,8 @@ Partial Public Class CertSearch
         Try
             ' Only MailBeeException is caught. Other exceptions propagate to the caller of the
             ' handler.
-            Dim s As CertificateStore = New CertificateStore(storeName, CertStoreType.System, Nothing)
-            Me._searchResults = s.FindCertificates(Me.textBoxSearch.Text, CertificateFields.All)
+            Dim store As CertificateStore = New CertificateStore(storeName, CertStoreType.System, Nothing)
+            Me._searchResults = store.FindCertificates(Me.textBoxSearch.Text, CertificateFields.All)
 
             ' update output results control
             Me.UpdateOutputResults()
@@ -154,11 +154,11 @@ Partial Public Class CertSearch
     End Sub
 
     ''' <summary>
-    ''' Despite its name, this handles radioButtonSelectFromFile. Both radio buttons share one group
+    ''' This radio button and radioButtonFindInStore share one group
     ''' box, so switching either flips that button and this runs on every switch. It then
     ''' re-searches the store when store mode is on.
     ''' </summary>
-    Private Sub radioButtonFindInStore_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles radioButtonSelectFromFile.CheckedChanged
+    Private Sub radioButtonSelectFromFile_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles radioButtonSelectFromFile.CheckedChanged
         ' event fired when radioButtonSelectFromFile checked/unchecked
         Me.EnableFormControls(Me.radioButtonSelectFromFile.Checked)
         Me.comboBoxStoreName_SelectedIndexChanged(sender, e)
@@ -191,13 +191,13 @@ Partial Public Class CertSearch
         For Each cert As Certificate In Me._searchResults
 
             ' The column order here must match the headers.
-            Dim listString As String() = {cert.IssuedTo, cert.IssuedBy, cert.EmailAddress, CStr(IIf(cert.HasPrivateKey, "Yes", "No"))}
+            Dim listString As String() = {cert.IssuedTo, cert.IssuedBy, cert.EmailAddress, IIf(cert.HasPrivateKey, "Yes", "No")}
 
             Dim item As New ListViewItem(listString)
             item.Tag = cert
 
             ' Add an item to the listview control if HideCertWithoutPrivateKey checkbox is not checked or listView item is certificate with private key
-            If Not (Me.checkBoxHideCertWithoutPrivateKey.Checked = True) Or cert.HasPrivateKey Then
+            If Not Me.checkBoxHideCertWithoutPrivateKey.Checked Or cert.HasPrivateKey Then
                 Me.listViewSearchResult.Items.Add(item)
             End If
         Next
@@ -219,8 +219,8 @@ Partial Public Class CertSearch
             Me.listViewSearchResult.Items.Clear()
 
             Try
-                ' key containter name to generate private key for Personal Information Exchange (*.pfx)
-                Dim certKeyContainerName As String = Nothing
+                ' password of the private key in a Personal Information Exchange (*.pfx) file
+                Dim pfxPassword As String = Nothing
                 ' Any extension other than .pfx or .p7b is loaded as Cer.
                 Dim fileType As CertFileType = CertFileType.Cer
                 ' Select the Certificate File Type ( Cer, p7b, pfx ) by the extension of the selected file
@@ -232,14 +232,14 @@ Partial Public Class CertSearch
                     Case ".pfx"
                         fileType = CertFileType.PFX
 
-                        ' A .pfx needs a key container name before loading. Cancelling leaves both
+                        ' A .pfx needs its password before loading. Cancelling leaves both
                         ' the list and the path box empty.
-                        Using certKeyContainerNameInput As New InputStr()
-                            ' invalidate previously selected certificate, key container name is required
+                        Using pfxPasswordInput As New InputStr()
+                            ' invalidate previously selected certificate, password is required
                             Me.textBoxCertFile.Text = String.Empty
-                            If certKeyContainerNameInput.ShowDialog() = DialogResult.OK Then
+                            If pfxPasswordInput.ShowDialog() = DialogResult.OK Then
                                 ' get value from the modal dialog
-                                certKeyContainerName = certKeyContainerNameInput.InputValue
+                                pfxPassword = pfxPasswordInput.InputValue
                             Else
                                 ' cancel button clicked, operation cancelled
                                 Exit Sub
@@ -247,8 +247,8 @@ Partial Public Class CertSearch
                         End Using
                 End Select
 
-                ' certKeyContainerName stays Nothing for .cer and .p7b files.
-                Dim cert As New Certificate(Me.openCertFileDialog.FileName, fileType, certKeyContainerName)
+                ' pfxPassword stays Nothing for .cer and .p7b files.
+                Dim cert As New Certificate(Me.openCertFileDialog.FileName, fileType, pfxPassword)
                 Me._searchResults.Add(cert)
 
                 Me.textBoxCertFile.Text = Me.openCertFileDialog.FileName
@@ -272,7 +272,7 @@ Partial Public Class CertSearch
 
     Private Sub comboBoxStoreName_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles comboBoxStoreName.SelectedIndexChanged
         ' update search results base for further store search ( depending on store type )
-        If Me.radioButtonFindInStore.Checked = True Then
+        If Me.radioButtonFindInStore.Checked Then
             Me.SearchInSystemStore()
         End If
     End Sub

@@ -12,7 +12,7 @@ Partial Public Class FormMain
     ''' Builds a plain-text message, optionally signs and then encrypts it, and sends it. Only
     ''' MailBee errors are caught; any other exception propagates to the caller.
     ''' </summary>
-    Private Async Function buttonSendEmail_ClickAsync() As Task
+    Private Async Function buttonSend_ClickAsync() As Task
         If Not InitMailBeeLicense() Then
             Return
         End If
@@ -38,8 +38,7 @@ Partial Public Class FormMain
                 smtp.Message = smime.Encrypt(smtp.Message, encryptionCerts)
             End If
 
-            ' IIf returns Object, so the result must be cast back to the enum.
-            Dim mode As AuthenticationMethods = CType(IIf(checkBoxUseSMTPAuth.Checked, AuthenticationMethods.Auto, AuthenticationMethods.None), AuthenticationMethods)
+            Dim mode As AuthenticationMethods = IIf(checkBoxUseSMTPAuth.Checked, AuthenticationMethods.Auto, AuthenticationMethods.None)
             Dim server As SmtpServer = smtp.SmtpServers.Add(textBoxSMTPServer.Text, textBoxSMTPUserName.Text, textBoxSMTPPassword.Text, mode)
             server.AuthOptions = AuthenticationOptions.PreferSimpleMethods ' our demo server requirement
 
@@ -126,7 +125,7 @@ Partial Public Class FormMain
     ''' Fields are cleared before the license check, so a failed check or an empty mailbox leaves no
     ''' data from a previous message.
     ''' </summary>
-    Private Async Function buttonReceiveEmail_ClickAsync() As Task
+    Private Async Function buttonGetLastEmail_ClickAsync() As Task
         textBoxIncomingMailFrom.Text = String.Empty
         textBoxIncomingMailTo.Text = String.Empty
         textBoxIncomingMailSubject.Text = String.Empty
@@ -170,7 +169,7 @@ Partial Public Class FormMain
                             Console.Out.NewLine & "By default, ""MY"" (Personal) system store of the " & _
                             "certificates will be used.")
                     End If
-                    Dim result As DecryptionResult = smime.Decrypt(msg, decryptionStore)
+                    Dim result As SmimeResult = smime.Decrypt(msg, decryptionStore)
                     msg = result.DecryptedMessage
                     ' Decrypt returns a different message object, so the parser setting has to be
                     ' applied again.
@@ -180,7 +179,7 @@ Partial Public Class FormMain
 
                 If msg.IsSigned Then
 
-                    Dim vr As VerificationResult = smime.Verify(msg, MessageVerificationFlags.All, Nothing)
+                    Dim vr As SmimeResult = smime.Verify(msg, MessageVerificationFlags.All, Nothing)
 
                     ' This copy is consumed bit by bit below.
                     Dim tempVerificationResult As MessageVerificationFlags = vr.VerificationResult
@@ -270,11 +269,11 @@ Partial Public Class FormMain
     End Function
 
     Private Async Sub buttonSend_Click(ByVal sender As Object, ByVal e As EventArgs) Handles buttonSend.Click
-        Await buttonSendEmail_ClickAsync()
+        Await buttonSend_ClickAsync()
     End Sub
 
     Private Async Sub buttonGetLastEmail_Click(ByVal sender As Object, ByVal e As EventArgs) Handles buttonGetLastEmail.Click
-        Await buttonReceiveEmail_ClickAsync()
+        Await buttonGetLastEmail_ClickAsync()
     End Sub
 
     ''' <summary>

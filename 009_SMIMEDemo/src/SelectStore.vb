@@ -30,10 +30,9 @@ Public Class SelectStore
 
 	Private Sub buttonOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonOk.Click
 		Try
-			Dim searchFrom As String
+			Dim searchFrom As String = String.Empty
 			Dim searchType As CertStoreType = CertStoreType.System
 
-			searchFrom = String.Empty
 			If radioButtonSelectFromFile.Checked Then
 				searchFrom = textBoxCertFile.Text
 				searchType = CertStoreType.PFXFile
@@ -95,11 +94,11 @@ Public Class SelectStore
 			subitems(0) = cert.IssuedTo
 			subitems(1) = cert.IssuedBy
 			subitems(2) = cert.EmailAddress
-			subitems(3) = CStr(IIf(cert.HasPrivateKey, "Yes", "No"))
+			subitems(3) = IIf(cert.HasPrivateKey, "Yes", "No")
 
-			Dim svItem As New ListViewItem(subitems)
+			Dim listItem As New ListViewItem(subitems)
 
-			listViewSearchResult.Items.Add(svItem)
+			listViewSearchResult.Items.Add(listItem)
 		Next
 	End Sub
 
@@ -108,10 +107,8 @@ Public Class SelectStore
 			_certs.Clear()
 			listViewSearchResult.Items.Clear()
 			Try
-				Dim inputDlg As InputStr
 				Dim certFileType As CertFileType = CertFileType.Pfx
-				inputDlg = New InputStr()
-				Using inputDlg
+				Using inputDlg As New InputStr()
 					' The path is shown only after a successful load, so OK never opens a file that
 					' failed or was cancelled.
 					textBoxCertFile.Text = String.Empty
@@ -157,8 +154,8 @@ Public Class SelectStore
 
 		Try
 			Dim searchType As CertStoreType = CertStoreType.System
-			Dim storeName As New CertificateStore(searchFrom, searchType, Nothing)
-			_certs = storeName.GetAllCertificates()
+			Dim store As New CertificateStore(searchFrom, searchType, Nothing)
+			_certs = store.GetAllCertificates()
 			UpdateOutputResults()
 		Catch err As MailBeeException
 			MessageBox.Show(err.Message, "Error")

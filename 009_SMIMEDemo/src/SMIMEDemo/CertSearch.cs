@@ -272,7 +272,7 @@ namespace SMIMEDemo
 			this.radioButtonSelectFromFile.Size = new System.Drawing.Size(288, 24);
 			this.radioButtonSelectFromFile.TabIndex = 0;
 			this.radioButtonSelectFromFile.Text = "Select certificates from file";
-			this.radioButtonSelectFromFile.CheckedChanged += new System.EventHandler(this.radioButtonFindInStore_CheckedChanged);
+			this.radioButtonSelectFromFile.CheckedChanged += new System.EventHandler(this.radioButtonSelectFromFile_CheckedChanged);
 			// 
 			// groupBoxCertsFound
 			// 
@@ -350,7 +350,7 @@ namespace SMIMEDemo
 			this.ShowInTaskbar = false;
 			this.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent;
 			this.Text = " Select Certificate";
-			this.Load += new System.EventHandler(this.InputCert_Load);
+			this.Load += new System.EventHandler(this.CertSearch_Load);
 			this.groupBoxStoreLocation.ResumeLayout(false);
 			this.groupBoxCertsFound.ResumeLayout(false);
 			this.ResumeLayout(false);
@@ -358,13 +358,13 @@ namespace SMIMEDemo
 		}
 		#endregion
 
-		private void InputCert_Load(object sender, System.EventArgs e)
+		private void CertSearch_Load(object sender, System.EventArgs e)
 		{
 			// Set default mode.
 			this.radioButtonFindInStore.Checked = true;
 			// Setting Checked does not raise the handler when the value is already true, so it is
 			// called directly to apply the enabled states and run the first store search.
-			this.radioButtonFindInStore_CheckedChanged(sender, e);
+			this.radioButtonSelectFromFile_CheckedChanged(sender, e);
 		}
 
 		private void buttonSearch_Click(object sender, System.EventArgs e)
@@ -391,10 +391,10 @@ namespace SMIMEDemo
 
 			try 
 			{
-				MailBee.Security.CertStoreType storeLocation = MailBee.Security.CertStoreType.CertStoreUser;
+				MailBee.Security.CertStoreType storeLocation = MailBee.Security.CertStoreType.System;
 				MailBee.Security.CertificateStore fromStore = new MailBee.Security.CertificateStore(storeName, storeLocation, null);
 				// An empty search string matches every certificate in the store.
-				this._searchResults = fromStore.FindCertificates(this.textBoxSearch.Text, MailBee.Security.CertificateFields.CertificatesAll);
+				this._searchResults = fromStore.FindCertificates(this.textBoxSearch.Text, MailBee.Security.CertificateFields.All);
 				this.UpdateOutputResults();
 			} 
 			catch (MailBee.MailBeeException ex) 
@@ -437,7 +437,7 @@ namespace SMIMEDemo
 		/// Wired to radioButtonSelectFromFile, whose CheckedChanged fires whenever either radio
 		/// button of the pair is toggled.
 		/// </summary>
-		private void radioButtonFindInStore_CheckedChanged(object sender, System.EventArgs e)
+		private void radioButtonSelectFromFile_CheckedChanged(object sender, System.EventArgs e)
 		{
 			this.EnableFormControls(this.radioButtonSelectFromFile.Checked);
 			this.comboBoxStoreName_SelectedIndexChanged(sender, e);
@@ -509,18 +509,18 @@ namespace SMIMEDemo
 				{
 					string password = null;
 					// Files with an extension outside the switch fall back to DER X.509.
-					MailBee.Security.CertFileType certType = MailBee.Security.CertFileType.CertFileTypeX509Der; 
+					MailBee.Security.CertFileType certType = MailBee.Security.CertFileType.Cer; 
 					// Detect certificate file type and initialize accordingly.
 					switch (Path.GetExtension(this.openCertFileDialog.FileName).ToLower()) 
 					{
 						case ".cer": 
-							certType = MailBee.Security.CertFileType.CertFileTypeX509Der;
+							certType = MailBee.Security.CertFileType.Cer;
 							break;
 						case ".p7b": 
-							certType = MailBee.Security.CertFileType.CertFileTypeSignedPKCS7;
+							certType = MailBee.Security.CertFileType.P7B;
 							break;
 						case ".pfx":
-							certType = MailBee.Security.CertFileType.CertFileTypePKCS12;
+							certType = MailBee.Security.CertFileType.PFX;
 							// Cancelling the password prompt returns before the certificate is
 							// loaded; the file box was already cleared so no stale path stays
 							// shown.
