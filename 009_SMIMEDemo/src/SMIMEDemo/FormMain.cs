@@ -889,7 +889,7 @@ namespace SMIMEDemo
 						SmimeResult res = smime.Verify(msg, MessageVerificationFlags.All, null);
 						MessageVerificationFlags verificationResult = res.VerificationResult;
 
-						// None means no verification problem was raised under CheckAll, so only
+						// None means no verification problem was raised under All, so only
 						// then is the signature shown as valid.
 						if (verificationResult == MessageVerificationFlags.None)
 						{
