@@ -147,6 +147,10 @@ Public Class FormMain
             MessageBox.Show(ex.Message, "Error")
 
         Catch ex As Exception
+            If aborted Then
+                Application.Exit()
+                Return
+            End If
             MessageBox.Show(ex.Message)
             If pop.IsConnected Then
                 Try
@@ -243,6 +247,10 @@ Public Class FormMain
             MessageBox.Show(ex.Message, "Error")
 
         Catch ex As Exception
+            If aborted Then
+                Application.Exit()
+                Return
+            End If
             MessageBox.Show(ex.Message)
             If pop.IsConnected Then
                 Try

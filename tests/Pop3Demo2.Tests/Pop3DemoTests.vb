@@ -75,6 +75,21 @@ Public Class Pop3DemoTests
             End Sub)
     End Sub
 
+    ' Runs the program on this server and account; work starts a job and closes the window during
+    ' it. The program must end without a message box.
+    Private Shared Sub EndsWithoutABox(server As String, work As Action(Of FormMain))
+        Ui.Run(Sub()
+                   Assert.True(Ui.RunMain(Of FormMain)(AddressOf FormMain.Main,
+                                                       Sub(form)
+                                                           Ui.Find(Of TextBox)(form, "textBoxPop3Server").Text = server
+                                                           Ui.Find(Of TextBox)(form, "textBoxPop3User").Text = User
+                                                           Ui.Find(Of TextBox)(form, "textBoxPop3Password").Text = "secret"
+                                                           work(form)
+                                                       End Sub), "The program did not end.")
+                   Assert.Empty(Ui.Messages)
+               End Sub)
+    End Sub
+
     ' The window is closed while the header list (TOP) or the message (RETR) is downloading.
     <Theory, InlineData("TOP"), InlineData("RETR")>
     Public Sub ClosingTheWindowDuringADownloadEndsTheProgram(command As String)
@@ -101,31 +116,46 @@ Public Class Pop3DemoTests
                      End While
                  End Sub)
         Try
-            Ui.Run(Sub()
-                       Assert.True(Ui.RunMain(Of FormMain)(AddressOf FormMain.Main,
-                                                           Sub(form)
-                                                               Ui.Find(Of TextBox)(form, "textBoxPop3Server").Text = "127.0.0.4"
-                                                               Ui.Find(Of TextBox)(form, "textBoxPop3User").Text = User
-                                                               Ui.Find(Of TextBox)(form, "textBoxPop3Password").Text = "secret"
-                                                               If command = "TOP" Then
-                                                                   Ui.Find(Of Button)(form, "buttonGetMailList").PerformClick()
-                                                               Else
-                                                                   Activate(List(form, False))
-                                                               End If
-                                                               Ui.WaitUntil(Function() reached, 30)
-                                                               ' The closing window stays a moment, as on a slow machine, so what the program does then shows.
-                                                               AddHandler form.FormClosed, Sub()
-                                                                                               Dim closeBy = DateTime.Now.AddSeconds(2)
-                                                                                               Ui.WaitUntil(Function() Ui.Messages.Any() OrElse DateTime.Now > closeBy)
-                                                                                           End Sub
-                                                               form.Close()
-                                                           End Sub), "The program did not end.")
-                       Assert.Empty(Ui.Messages)
-                   End Sub)
+            EndsWithoutABox("127.0.0.4",
+                            Sub(form)
+                                If command = "TOP" Then
+                                    Ui.Find(Of Button)(form, "buttonGetMailList").PerformClick()
+                                Else
+                                    Activate(List(form, False))
+                                End If
+                                Ui.WaitUntil(Function() reached, 30)
+                                ' The closing window stays a moment, as on a slow machine, so what the program does then shows.
+                                AddHandler form.FormClosed, Sub()
+                                                                Dim closeBy = DateTime.Now.AddSeconds(2)
+                                                                Ui.WaitUntil(Function() Ui.Messages.Any() OrElse DateTime.Now > closeBy)
+                                                            End Sub
+                                form.Close()
+                            End Sub)
         Finally
             done.Set()
             proxy.Stop()
         End Try
+    End Sub
+
+    ' The window is closed between two rows of a long list, where the fill lets clicks through.
+    <Fact>
+    Public Sub ClosingTheWindowWhileTheListFillsEndsTheProgram()
+        Fill(Enumerable.Range(1, 15).Select(Function(i) Message("Message " & i)).ToArray())
+        Dim rowsAtClose As Integer = 0
+        EndsWithoutABox("localhost",
+                        Sub(form)
+                            Dim view = Ui.Find(Of ListView)(form, "listViewMsgs")
+                            Dim timer As New Timer With {.Interval = 1}
+                            AddHandler timer.Tick, Sub()
+                                                       If view.Items.Count = 0 Then Return
+                                                       timer.Dispose()
+                                                       rowsAtClose = view.Items.Count
+                                                       form.Close()
+                                                   End Sub
+                            timer.Start()
+                            Ui.Find(Of Button)(form, "buttonGetMailList").PerformClick()
+                        End Sub)
+        Assert.InRange(rowsAtClose, 1, 14)
     End Sub
 
     <Fact>
