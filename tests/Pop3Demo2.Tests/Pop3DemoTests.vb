@@ -31,6 +31,16 @@ Public Class Pop3DemoTests
         Return Ui.Find(Of ListView)(form, "listViewMsgs")
     End Function
 
+    ' Waits for the "View Message" window that the download opens.
+    Private Shared Function ShownViewer() As Form
+        Dim viewer As Form = Nothing
+        Ui.WaitUntil(Function()
+                         viewer = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) TypeOf f Is FormViewMsg AndAlso f.Visible)
+                         Return viewer IsNot Nothing
+                     End Function)
+        Return viewer
+    End Function
+
     ' Activates the first row, as a double-click does.
     Private Shared Sub Activate(view As ListView)
         view.Items(0).Selected = True
@@ -62,16 +72,36 @@ Public Class Pop3DemoTests
                 Fill(Message("Older"), Message("Newer", "notes.txt"))
                 Using form As FormMain = Open()
                     Activate(List(form, True))
-                    Dim viewer As Form = Nothing
-                    Ui.WaitUntil(Function()
-                                     viewer = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) TypeOf f Is FormViewMsg AndAlso f.Visible)
-                                     Return viewer IsNot Nothing
-                                 End Function)
+                    Dim viewer As Form = ShownViewer()
                     Dim shown = {"textBoxFrom", "textBoxSubject", "textBoxBody", "textBoxAttachments"}.Select(Function(n) Ui.Find(Of TextBox)(viewer, n).Text).ToArray()
                     viewer.Invoke(New MethodInvoker(AddressOf viewer.Close))
                     Assert.Equal({"""Ann"" <ann@security.test>", "Newer", "Body of Newer", "notes.txt; "}, shown)
                     WaitForStatus(form, "Completed successfully")
                 End Using
+            End Sub)
+    End Sub
+
+    ' The progress handlers set the status label directly, so the events must come on the form's thread.
+    <Fact>
+    Public Sub ProgressReachesTheStatusOnTheFormsThread()
+        Ui.Run(
+            Sub()
+                Fill(Message("Only", "notes.txt"))
+                Control.CheckForIllegalCrossThreadCalls = True
+                Try
+                    Using form As FormMain = Open()
+                        Dim view = List(form, False)
+                        ' The viewer is opened from the worker thread, so the check ends with the download.
+                        Dim status = Ui.Find(Of Label)(form, "labelStatus")
+                        AddHandler status.TextChanged, Sub() Control.CheckForIllegalCrossThreadCalls = status.Text <> "Completed successfully"
+                        Activate(view)
+                        Dim viewer As Form = ShownViewer()
+                        viewer.Invoke(New MethodInvoker(AddressOf viewer.Close))
+                        Assert.Empty(Ui.Messages)
+                    End Using
+                Finally
+                    Control.CheckForIllegalCrossThreadCalls = False
+                End Try
             End Sub)
     End Sub
 

@@ -2,6 +2,7 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Threading;
 using System.Threading.Tasks;
 using MailKit.Net.Pop3;
 using MailBee.Mime;
@@ -51,6 +52,8 @@ namespace MailBee.Pop3Mail
 	{
 		private readonly Pop3Client client;
 		private readonly MailSession session;
+		private readonly Thread thread = Thread.CurrentThread;
+		private readonly SynchronizationContext context = SynchronizationContext.Current;
 		private Task pendingConnect;
 
 		public Pop3()
@@ -158,7 +161,7 @@ namespace MailBee.Pop3Mail
 				{
 					using (Stream stream = await client.GetStreamAsync(index - 1, true, t))
 						messages.Add(Describe(MailMessage.Load(stream), index, sizes[index - 1], uids[index - 1]));
-					MessageDownloaded?.Invoke(this, new Pop3MessageDownloadedEventArgs());
+					Raise(() => MessageDownloaded?.Invoke(this, new Pop3MessageDownloadedEventArgs()));
 				}
 				return messages;
 			});
@@ -210,7 +213,7 @@ namespace MailBee.Pop3Mail
 				for (int index = start; index < start + count; index++)
 				{
 					messages.Add(await DownloadMessage(index));
-					MessageDownloaded?.Invoke(this, new Pop3MessageDownloadedEventArgs());
+					Raise(() => MessageDownloaded?.Invoke(this, new Pop3MessageDownloadedEventArgs()));
 				}
 				return messages;
 			});
@@ -221,11 +224,23 @@ namespace MailBee.Pop3Mail
 			return session.Run(async t =>
 			{
 				var progress = new ChunkProgress(total =>
-					MessageDataChunkReceived?.Invoke(this, new Pop3MessageDataChunkReceivedEventArgs(total)));
+					Raise(() => MessageDataChunkReceived?.Invoke(this, new Pop3MessageDataChunkReceivedEventArgs(total))));
 				int size = await client.GetMessageSizeAsync(index - 1, t);
 				string uid = (client.Capabilities & Pop3Capabilities.UIDL) != 0 ? await client.GetMessageUidAsync(index - 1, t) : string.Empty;
 				return Describe(MailMessage.FromMimeMessage(await client.GetMessageAsync(index - 1, t, progress)), index, size, uid);
 			});
+		}
+
+		/// <summary>
+		/// Raises an event on the thread that created this object; from another thread (the synchronous
+		/// methods) it is posted to that thread's SynchronizationContext, where it had one.
+		/// </summary>
+		private void Raise(Action raise)
+		{
+			if (context == null || Thread.CurrentThread == thread)
+				raise();
+			else
+				context.Post(s => raise(), null);
 		}
 
 		private static MailMessage Describe(MailMessage msg, int index, int size, string uid)
